@@ -14,6 +14,7 @@ Namespace IXVEVIKBack
         Public Shared Property DatabaseFile As String
 
         Private Shared Function Open() As SqliteConnection
+            ' Enlist=N: every statement commits on its own, even on a thread that holds an ambient transaction.
             Dim loConn As New SqliteConnection("Data Source=" & DatabaseFile & ";Enlist=N")
             loConn.Open()
             Return loConn
