@@ -2,10 +2,8 @@
 Namespace R_Common
 
     Public Enum eCRUDMode
-        NormalMode
         AddMode
         EditMode
-        DeleteMode
     End Enum
 
     ''' <summary>The fault detail a service sends back: every collected error message.</summary>
