@@ -6,7 +6,7 @@ Imports BFM00300COMMON
 ''' Service for BFM00303DTO records: activation, delete, transaction check, defaults, read and
 ''' save. Each call creates its own BFM00303CLS, and errors are raised only after the Try block.
 ''' </summary>
-Public Class BFM00303Service
+Partial Public Class BFM00303Service
     Implements IBFM00303Service
 
     ''' <summary>

@@ -5,14 +5,11 @@ Imports BFM00300COMMON
 ''' <summary>
 ''' Service for BFM00304DTO. getHintInfo4 is the only member here that calls the backend.
 ''' </summary>
-Public Class BFM00304Service
+Partial Public Class BFM00304Service
     Implements IBFM00304Service
 
     Public Sub Svc_R_Delete(poEntity As BFM00304DTO) Implements IBFM00304Service.Svc_R_Delete
     End Sub
-
-    Public Function Svc_R_GetRecord(poEntity As BFM00304DTO) As BFM00304DTO Implements IBFM00304Service.Svc_R_GetRecord
-    End Function
 
     Public Function Svc_R_Save(poEntity As BFM00304DTO, poCRUDMode As R_Common.eCRUDMode) As BFM00304DTO Implements IBFM00304Service.Svc_R_Save
     End Function

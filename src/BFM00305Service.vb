@@ -5,7 +5,7 @@ Imports BFM00300Back
 ''' WCF entry point for BFM00305 records. Each operation hands the DTO to a new BFM00305CLS and
 ''' reports back-end failures as a service fault.
 ''' </summary>
-Public Class BFM00305Service
+Partial Public Class BFM00305Service
     Implements IBFM00305Service
     Public Sub Svc_R_Delete(poEntity As BFM00305DTO) Implements IBFM00305Service.Svc_R_Delete
         Dim lcls As New BFM00305CLS
