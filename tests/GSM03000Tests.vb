@@ -31,7 +31,7 @@ Public Class GSM03000Tests
 
     <Fact>
     Public Sub ListsAreReadForTheCompanyAndUserOfTheContext()
-        Sql("INSERT INTO USERS VALUES ('LST', 'U1', 'Ann'), ('LST', 'U2', 'Bob'), ('OTHER', 'U3', 'Cid')")
+        Sql("INSERT INTO USERS (CCOMPANY_ID, CUSER_ID, CUSER_NAME) VALUES ('LST', 'U1', 'Ann'), ('LST', 'U2', 'Bob'), ('OTHER', 'U3', 'Cid')")
         Sql("INSERT INTO MENU VALUES ('LST', 'M1', 'Orders'), ('LST', 'M2', 'Invoices')")
         Sql("INSERT INTO USER_MENU_APPROVAL VALUES ('LST', 'U1', 'M1', 1), ('LST', 'U2', 'M2', 1)")
 
@@ -48,7 +48,7 @@ Public Class GSM03000Tests
     <Fact>
     Public Sub ALongListComesBackWholeAcrossSeveralChunks()
         For lnUser = 1 To 300
-            Sql("INSERT INTO USERS VALUES ('BIG', @CUSER_ID, 'A user with a name long enough to fill the chunks')", New With {.CUSER_ID = $"U{lnUser:000}"})
+            Sql("INSERT INTO USERS (CCOMPANY_ID, CUSER_ID, CUSER_NAME) VALUES ('BIG', @CUSER_ID, 'A user with a name long enough to fill the chunks')", New With {.CUSER_ID = $"U{lnUser:000}"})
         Next
         Dim loUsers = Stream(Of IGSM03000StreamingService, GSM03000CommonDTO)("GSM03000StreamingService", Function(c) c.getUserList(), "CCOMPANY_ID", "BIG")
         Assert.Equal(300, loUsers.Count)
