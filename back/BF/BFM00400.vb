@@ -7,7 +7,7 @@ Namespace BFM00400Common
         Public Property CNAME As String
     End Class
 
-    ''' <summary>A row of a property's payment-gateway configurations.</summary>
+    ''' <summary>A row of a property's payment-gateway configurations (and the columns of the record, BFM00400DTO).</summary>
     Public Class BFM00400CommonDTO
         Public Property CPROPERTY_ID As String
         Public Property CPAYMENT_GATEWAY As String
@@ -25,14 +25,10 @@ Namespace BFM00400Back
     ''' the merchant id and how many hours a virtual account stays open (NVA_EXPIRED_TIME).
     ''' </summary>
     Public Class BFM00400DTO
+        Inherits BFM00400Common.BFM00400CommonDTO
         Public Property CCOMPANY_ID As String
         Public Property CUSER_ID As String
         Public Property CLANG_ID As String
-        Public Property CPROPERTY_ID As String
-        Public Property CPAYMENT_GATEWAY As String
-        Public Property CMERCHANT_ID As String
-        Public Property NVA_EXPIRED_TIME As Integer
-        Public Property LACTIVE As Boolean
     End Class
 
     Public Class BFM00400CLS
