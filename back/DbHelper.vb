@@ -13,9 +13,9 @@ Namespace IXVEVIKBack
         ''' <summary>The SQLite database file; the start sets it from the DatabaseFile setting.</summary>
         Public Shared Property DatabaseFile As String
 
-        Private Shared Function Open() As SqliteConnection
+        Private Shared Function Open(Optional pcConnectionString As String = Nothing) As SqliteConnection
             ' Enlist=N: every statement commits on its own, even on a thread that holds an ambient transaction.
-            Dim loConn As New SqliteConnection("Data Source=" & DatabaseFile & ";Enlist=N")
+            Dim loConn As New SqliteConnection(If(pcConnectionString, "Data Source=" & DatabaseFile) & ";Enlist=N")
             loConn.Open()
             Return loConn
         End Function
@@ -37,9 +37,10 @@ Namespace IXVEVIKBack
             End Using
         End Function
 
-        Public Shared Function Query(Of T As New)(pcSql As String, poParam As Object) As List(Of T)
+        ''' <summary>The rows of a query; on the database of pcConnectionString when one is given.</summary>
+        Public Shared Function Query(Of T As New)(pcSql As String, poParam As Object, Optional pcConnectionString As String = Nothing) As List(Of T)
             Dim loRows As New List(Of T)
-            Using loConn = Open(), loCmd = Command(loConn, pcSql, poParam), loReader = loCmd.ExecuteReader()
+            Using loConn = Open(pcConnectionString), loCmd = Command(loConn, pcSql, poParam), loReader = loCmd.ExecuteReader()
                 While loReader.Read()
                     Dim loRow As New T
                     For lnCol = 0 To loReader.FieldCount - 1

@@ -11,7 +11,7 @@ Imports System.ServiceModel
 Public Class SAM02700Service
     Implements ISAM02700Service
 
-    Public Function Svc_R_GetRecord(poEntity As SAM02700DTO) As SAM02700DTO Implements ISAM02700Service.R_GetRecord
+    Public Function Svc_R_GetRecord(poEntity As SAM02700DTO) As SAM02700DTO Implements ISAM02700Service.Svc_R_GetRecord
         Dim loEx As New R_Exception
         Dim lo_Result As SAM02700DTO
         Dim loCls As New SAM02700Cls()
@@ -31,7 +31,7 @@ Public Class SAM02700Service
         Return lo_Result
     End Function
 
-    Public Function Svc_R_Save(poEntity As SAM02700DTO, poCRUDMode As R_Common.eCRUDMode) As SAM02700DTO Implements ISAM02700Service.R_Save
+    Public Function Svc_R_Save(poEntity As SAM02700DTO, poCRUDMode As R_Common.eCRUDMode) As SAM02700DTO Implements ISAM02700Service.Svc_R_Save
         Dim loEx As New R_Exception
         Dim lo_Result As SAM02700DTO
         Dim loCls As New SAM02700Cls()
@@ -51,7 +51,7 @@ Public Class SAM02700Service
         Return lo_Result
     End Function
 
-    Public Sub Svc_R_Delete(ByVal poEntity As SAM02700DTO) Implements ISAM02700Service.R_Delete
+    Public Sub Svc_R_Delete(ByVal poEntity As SAM02700DTO) Implements ISAM02700Service.Svc_R_Delete
         Dim loEx As New R_Exception
         Dim loCls As New SAM02700Cls()
 
