@@ -63,14 +63,23 @@ Public Module Harness
     ''' chunked reply into rows.
     ''' </summary>
     Public Function Stream(Of TContract, TRow)(pcClass As String, poCall As Func(Of TContract, Message), ParamArray paContext() As String) As List(Of TRow)
+        Dim laBytes = Reply(pcClass, poCall, paContext).GetBody(Of List(Of Byte()))().SelectMany(Function(c) c).ToArray()
+        Return DirectCast(New DataContractSerializer(GetType(List(Of TRow))).ReadObject(New MemoryStream(laBytes)), List(Of TRow))
+    End Function
+
+    ''' <summary>A streaming call whose reply holds the rows themselves, unchunked.</summary>
+    Public Function Rows(Of TContract, TRow)(pcClass As String, poCall As Func(Of TContract, Message), ParamArray paContext() As String) As List(Of TRow)
+        Return Reply(pcClass, poCall, paContext).GetBody(Of List(Of TRow))()
+    End Function
+
+    Private Function Reply(Of TContract)(pcClass As String, poCall As Func(Of TContract, Message), paContext() As String) As Message
         Dim loChannel = Client(Of TContract)(pcClass)
         Using New OperationContextScope(DirectCast(loChannel, IContextChannel))
             For lnIndex = 0 To paContext.Length - 1 Step 2
                 OperationContext.Current.OutgoingMessageHeaders.Add(
                     MessageHeader.CreateHeader(paContext(lnIndex), R_Utility.STREAMING_CONTEXT_NAMESPACE, paContext(lnIndex + 1)))
             Next
-            Dim laBytes = poCall(loChannel).GetBody(Of List(Of Byte()))().SelectMany(Function(c) c).ToArray()
-            Return DirectCast(New DataContractSerializer(GetType(List(Of TRow))).ReadObject(New MemoryStream(laBytes)), List(Of TRow))
+            Return poCall(loChannel)
         End Using
     End Function
 
