@@ -1,5 +1,6 @@
 Imports IXVEVIKBack
 Imports BLR00100Common
+Imports BLT00100Back
 
 Namespace BLR00100Common
 
@@ -50,22 +51,15 @@ Namespace BLR00100Back
         End Function
 
         Public Function getCmbBuilding(poParam As BLR00100DTO) As List(Of ComboboxDTO)
-            Return DbHelper.Query(Of ComboboxDTO)("SELECT CBUILDING_ID AS CCODE, CBUILDING_NAME AS CNAME FROM BUILDING " &
-                "WHERE CPROPERTY_ID = @CPROPERTY_ID ORDER BY CBUILDING_ID", poParam)
+            Return DbHelper.Query(Of ComboboxDTO)(BLT00100CLS.SELECT_BUILDING, poParam)
         End Function
 
         Public Function getCmbGender(pcPropertyID As String) As List(Of ComboboxDTO)
-            Return CodeList("GENDER")
+            Return BLT00100CLS.CodeList(Of ComboboxDTO)("GENDER")
         End Function
 
         Public Function getCmbNationality(pcPropertyID As String) As List(Of ComboboxDTO)
-            Return CodeList("NATIONALITY")
-        End Function
-
-        ''' <summary>A code set of CODE_LIST; these lists are asked for without a language, so in English.</summary>
-        Private Function CodeList(pcClass As String) As List(Of ComboboxDTO)
-            Return DbHelper.Query(Of ComboboxDTO)("SELECT CCODE, CNAME FROM CODE_LIST WHERE CLANG_ID = @CLANG_ID AND CCLASS_ID = @CCLASS_ID ORDER BY CCODE",
-                                                  New With {.CLANG_ID = "EN", .CCLASS_ID = pcClass})
+            Return BLT00100CLS.CodeList(Of ComboboxDTO)("NATIONALITY")
         End Function
 
         ''' <summary>

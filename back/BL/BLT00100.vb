@@ -131,9 +131,12 @@ Namespace BLT00100Back
                 "ORDER BY P.CPROPERTY_ID", poParam)
         End Function
 
+        ''' <summary>The buildings of the property (BLR00100 lists them too).</summary>
+        Friend Const SELECT_BUILDING As String =
+            "SELECT CBUILDING_ID AS CCODE, CBUILDING_NAME AS CNAME FROM BUILDING WHERE CPROPERTY_ID = @CPROPERTY_ID ORDER BY CBUILDING_ID"
+
         Public Function getCmbBuilding(poParam As BLT00100DTO) As List(Of ComboboxDTO)
-            Return DbHelper.Query(Of ComboboxDTO)("SELECT CBUILDING_ID AS CCODE, CBUILDING_NAME AS CNAME FROM BUILDING " &
-                "WHERE CPROPERTY_ID = @CPROPERTY_ID ORDER BY CBUILDING_ID", poParam)
+            Return DbHelper.Query(Of ComboboxDTO)(SELECT_BUILDING, poParam)
         End Function
 
         Public Function getCmbFloor(poParam As BLT00100DTO) As List(Of ComboboxDTO)
@@ -160,32 +163,32 @@ Namespace BLT00100Back
         End Function
 
         Public Function getCmbGender(pcPropertyID As String) As List(Of ComboboxDTO)
-            Return CodeList("GENDER")
+            Return CodeList(Of ComboboxDTO)("GENDER")
         End Function
 
         Public Function getCmbIDType(pcPropertyID As String) As List(Of ComboboxDTO)
-            Return CodeList("ID_TYPE")
+            Return CodeList(Of ComboboxDTO)("ID_TYPE")
         End Function
 
         Public Function getCmbNationality(pcPropertyID As String) As List(Of ComboboxDTO)
-            Return CodeList("NATIONALITY")
+            Return CodeList(Of ComboboxDTO)("NATIONALITY")
         End Function
 
         Public Function getCmbRelation(pcPropertyID As String) As List(Of ComboboxDTO)
-            Return CodeList("RELATION")
+            Return CodeList(Of ComboboxDTO)("RELATION")
         End Function
 
         Public Function getCmbTransStatus() As List(Of ComboboxDTO)
-            Return CodeList("BLT_TRANS_STATUS")
+            Return CodeList(Of ComboboxDTO)("BLT_TRANS_STATUS")
         End Function
 
         Public Function getCmbTransType() As List(Of ComboboxDTO)
-            Return CodeList("BLT_TRANS_TYPE")
+            Return CodeList(Of ComboboxDTO)("BLT_TRANS_TYPE")
         End Function
 
-        ''' <summary>A code set of CODE_LIST; these lists are asked for without a language, so in English.</summary>
-        Private Function CodeList(pcClass As String) As List(Of ComboboxDTO)
-            Return DbHelper.Query(Of ComboboxDTO)("SELECT CCODE, CNAME FROM CODE_LIST WHERE CLANG_ID = @CLANG_ID AND CCLASS_ID = @CCLASS_ID ORDER BY CCODE",
+        ''' <summary>A code set of CODE_LIST (BLR00100 lists some too); these lists are asked for without a language, so in English.</summary>
+        Friend Shared Function CodeList(Of T As New)(pcClass As String) As List(Of T)
+            Return DbHelper.Query(Of T)("SELECT CCODE, CNAME FROM CODE_LIST WHERE CLANG_ID = @CLANG_ID AND CCLASS_ID = @CCLASS_ID ORDER BY CCODE",
                                                   New With {.CLANG_ID = "EN", .CCLASS_ID = pcClass})
         End Function
 
