@@ -89,4 +89,92 @@ Public Class BPMTests
         Assert.Equal("ACTIVE", DbHelper.Query(Of BPM00101DTO)("SELECT CACTION FROM ACTIVITY_APPROVAL_LOG WHERE CCOMPANY_ID = 'BPM4' AND CUSER_ID = 'BPM4U1'", Nothing).Single().CACTION)
     End Sub
 
+    <Fact>
+    Public Sub ApproversAreMaintainedAndUserDetailsRead()
+        Users("BPM5", "BPM5U1")
+        Dim loClient = Client(Of IBPM00110Service)("BPM00110Service")
+        Dim Approver = Function(pnSequence As Integer) New BPM00110DTO With {.CCOMPANY_ID = "BPM5", .CAPPROVAL_CODE = "ACTIVE", .CUSER_ID = "BPM5U1", .NSEQUENCE = pnSequence}
+
+        Dim laRows = Maintain(loClient, Approver(1), Approver(2))
+        Assert.Equal({"Name BPM5U1", "2"}, {laRows(0).CUSER_NAME, laRows(1).NSEQUENCE.ToString()})
+        Assert.Equal("Name BPM5U1", loClient.getUserDetailById(Approver(0)).CUSER_NAME)
+        Assert.Contains("not found", Fault(Sub() loClient.getUserDetailById(New BPM00110DTO With {.CCOMPANY_ID = "BPM5", .CUSER_ID = "NOBODY"})))
+    End Sub
+
+    <Fact>
+    Public Sub ActivityApprovalsAreMaintainedAndListed()
+        Dim Approval = Function(pcCode As String, plActive As Boolean) New BPM00500DTO With {.CCOMPANY_ID = "BPM6", .CAPPROVAL_CODE = pcCode, .CAPPROVAL_NAME = "Activate", .LACTIVE = plActive}
+        Dim loClient = Client(Of IBPM00500Service)("BPM00500Service")
+        Assert.False(Maintain(loClient, Approval("X", True), Approval("X", False))(1).LACTIVE)
+        loClient.Svc_R_Save(Approval("ACTIVE", True), eCRUDMode.AddMode)
+        loClient.Svc_R_Save(Approval("INACTIVE", False), eCRUDMode.AddMode)
+        Users("BPM6", "BPM6U1", "BPM6U2", "BPM6U3")
+        Sql("INSERT INTO ACTIVITY_APPROVAL_USER (CCOMPANY_ID, CAPPROVAL_CODE, CUSER_ID, NSEQUENCE) VALUES ('BPM6', 'ACTIVE', 'BPM6U3', 1), ('BPM6', 'ACTIVE', 'BPM6U1', 2)")
+        Dim List = Function(pcCall As String) Rows(Of IBPM00500StreamingService, BPM00500StreamDTO)(pcCall, "CCOMPANY_ID", "BPM6", "CAPPROVAL_CODE", "ACTIVE")
+
+        Assert.Equal({"ACTIVE", "INACTIVE"}, List("GetActivityApprovalList").Select(Function(r) r.CAPPROVAL_CODE))
+        Assert.Equal({"ACTIVE"}, List("GetCmbApprovalList").Select(Function(r) r.CAPPROVAL_CODE))
+        Assert.Equal({"BPM6U1", "BPM6U2", "BPM6U3"}, List("GetCmbUserList").Select(Function(r) r.CUSER_ID))
+        Assert.Equal({"Name BPM6U3", "Name BPM6U1"}, List("GetActivityApprovalUserList").Select(Function(r) r.CUSER_NAME))
+        Assert.Equal({"BPM6U2"}, List("GetMultipleAssignmentList").Select(Function(r) r.CUSER_ID))
+    End Sub
+
+    <Fact>
+    Public Sub TenantsAreMaintainedAndListed()
+        Sql("INSERT INTO PROPERTY (CCOMPANY_ID, CPROPERTY_ID, CPROPERTY_NAME) VALUES ('BPM7', 'BPM7P', 'Tower'), ('BPM7', 'BPM7Q', 'Plaza'), ('BPM7X', 'BPM7X', 'Other')")
+        Sql("INSERT INTO USER_PROPERTY (CCOMPANY_ID, CUSER_ID, CPROPERTY_ID) VALUES ('BPM7', 'BPM7U', 'BPM7Q')")
+        Sql("INSERT INTO UNIT (CCOMPANY_ID, CPROPERTY_ID, CBUILDING_ID, CFLOOR_ID, CUNIT_ID, CUNIT_NAME) VALUES ('BPM7', 'BPM7P', 'B', 'F', 'U1', 'Unit one')")
+        Sql("INSERT INTO TENANT (CCOMPANY_ID, CPROPERTY_ID, CTENANT_ID, CTENANT_NAME, CBUILDING_ID, CFLOOR_ID, CUNIT_ID) VALUES ('BPM7', 'BPM7Q', 'T1', 'Ann', 'B', 'F', 'U9'), ('BPM7X', 'BPM7X', 'T1', 'Ann', 'B', 'F', 'U1')")
+        Sql("INSERT INTO TENANT_DOCUMENT (CCOMPANY_ID, CPROPERTY_ID, CTENANT_ID, CDOC_NO, CDOC_NAME) VALUES ('BPM7', 'BPM7P', 'T1', 'D1', 'Lease')")
+        Dim Tenant = Function(pcName As String) New BPM00200DTO With {.CCOMPANY_ID = "BPM7", .CPROPERTY_ID = "BPM7P", .CTENANT_ID = "T1", .CTENANT_NAME = pcName,
+                                                                        .CBUILDING_ID = "B", .CFLOOR_ID = "F", .CUNIT_ID = "U1"}
+        Dim loClient = Client(Of IBPM00200Service)("BPM00200Service")
+        Assert.Equal("Bob", Maintain(loClient, Tenant("Ann"), Tenant("Bob"))(1).CTENANT_NAME)
+        loClient.Svc_R_Save(Tenant("Ann"), eCRUDMode.AddMode)
+        Dim List = Function(pcCall As String) Rows(Of IBPM00200StreamingService, BPM00200StreamDTO)(pcCall, "CPROPERTY_ID", "BPM7P", "CTENANT_ID", "T1",
+                                                                                                       "CCOMPANY_ID", "BPM7", "CUSER_ID", "BPM7U")
+
+        Assert.Equal({"Unit one"}, List("GetTenantList").Select(Function(r) r.CUNIT_NAME))
+        Assert.Equal({"Tower", "Plaza"}, List("GetTenantPropertyList").Select(Function(r) r.CPROPERTY_NAME))
+        Assert.Equal({"Lease"}, List("GetTenantDocList").Select(Function(r) r.CDOC_NAME))
+        Assert.Equal({"BPM7Q"}, List("GetCmbProperty").Select(Function(r) r.CPROPERTY_ID))
+        Assert.Equal(2, Rows(Of IBPM00200StreamingService, BPM00200StreamDTO)("GetCmbProperty", "CCOMPANY_ID", "BPM7").Count)
+    End Sub
+
+    <Fact>
+    Public Sub TenantDocumentIsMaintained()
+        Dim Document = Function(pcName As String) New BPM00201DTO With {.CCOMPANY_ID = "BPM8", .CPROPERTY_ID = "BPM8P", .CTENANT_ID = "T1", .CDOC_NO = "D1", .CDOC_NAME = pcName}
+        Assert.Equal("Permit", Maintain(Client(Of IBPM00201Service)("BPM00201Service"), Document("Lease"), Document("Permit"))(1).CDOC_NAME)
+    End Sub
+
+    <Fact>
+    Public Sub TenantDiscountsAreMaintainedAndListed()
+        Sql("INSERT INTO PA_VEHICLE_TYPE (CCOMPANY_ID, CPROPERTY_ID, CVEHICLE_TYPE, CVEHICLE_TYPE_NAME, LACTIVE) VALUES ('BPM9', 'BPM9P', 'CAR', 'Car', 1), " &
+            "('BPM9', 'BPM9P', 'BIKE', 'Bike', 1), ('BPM9', 'BPM9P', 'BUS', 'Bus', 0)")
+        Dim Discount = Function(pcUnit As String, pcType As String, pnDiscount As Decimal) New BPM00202DTO With {.CCOMPANY_ID = "BPM9", .CPROPERTY_ID = "BPM9P",
+            .CTENANT_ID = "T1", .CUNIT_ID = pcUnit, .CVEHICLE_TYPE = pcType, .CUNIT_TYPE = "SHOP", .NDISCOUNT = pnDiscount}
+        Dim loClient = Client(Of IBPM00202Service)("BPM00202Service")
+        Dim laRows = Maintain(loClient, Discount("U1", "CAR", 10), Discount("U1", "CAR", 12.5D))
+        Assert.Equal({"Car", "12.5"}, {laRows(0).CVEHICLE_TYPE_NAME, laRows(1).NDISCOUNT.ToString(Globalization.CultureInfo.InvariantCulture)})
+        loClient.Svc_R_Save(Discount("U1", "CAR", 10), eCRUDMode.AddMode)
+        loClient.Svc_R_Save(Discount("U2", "BIKE", 5), eCRUDMode.AddMode)
+
+        Assert.Equal({"BIKE", "CAR"}, Rows(Of IBPM00200StreamingService, ComboboxDTO)("getCmbVehicleType", "CPROPERTY_ID", "BPM9P").Select(Function(r) r.CCODE))
+        Dim List = Function(pcUnit As String) Rows(Of IBPM00200StreamingService, BPM00200StreamDTO)("getTenantDiscountList", "CPROPERTY_ID", "BPM9P", "CTENANT_ID", "T1", "CUNIT_ID", pcUnit)
+        Assert.Equal({"Car", "Bike"}, List("").Select(Function(r) r.CVEHICLE_TYPE_NAME))
+        Assert.Equal({5D}, List("U2").Select(Function(r) r.NDISCOUNT))
+    End Sub
+
+    <Fact>
+    Public Sub TransactionTypesAreMaintainedAndListed()
+        Dim Transaction = Function(pcCode As String, pcName As String) New BPM00300DTO With {.CCOMPANY_ID = "BPM10", .CTRANSACTION_CODE = pcCode, .CTRANSACTION_NAME = pcName, .LACTIVE = True}
+        Dim loClient = Client(Of IBPM00300Service)("BPM00300Service")
+        Assert.Equal("Renovation", Maintain(loClient, Transaction("T1", "Repair"), Transaction("T1", "Renovation"))(1).CTRANSACTION_NAME)
+        loClient.Svc_R_Save(Transaction("T2", "Move in"), eCRUDMode.AddMode)
+        Sql("INSERT INTO PROPERTY (CCOMPANY_ID, CPROPERTY_ID, CPROPERTY_NAME) VALUES ('BPM10', 'BPM10P', 'Tower')")
+
+        Assert.Equal({"Move in"}, Rows(Of IBPM00300StreamingService, BPM00300StreamDTO)("GetTransactionList", "CCOMPANY_ID", "BPM10").Select(Function(r) r.CTRANSACTION_NAME))
+        Assert.Equal({"Tower"}, Rows(Of IBPM00300StreamingService, BPM00300StreamDTO)("GetCmbProperty", "CCOMPANY_ID", "BPM10").Select(Function(r) r.CPROPERTY_NAME))
+    End Sub
+
 End Class
