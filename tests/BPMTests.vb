@@ -60,13 +60,13 @@ Public Class BPMTests
         Sql("INSERT INTO PROPERTY (CCOMPANY_ID, CPROPERTY_ID, CPROPERTY_NAME, CSTATUS) VALUES ('BPM3', 'BPM3A', 'A', 'NEW'), " &
             "('BPM3', 'BPM3B', 'B', 'ACTIVE'), ('BPM3', 'BPM3C', 'C', 'INACTIVE'), ('BPM3', 'BPM3D', 'D', 'ACTIVE')")
         Sql("INSERT INTO USER_PROPERTY (CCOMPANY_ID, CUSER_ID, CPROPERTY_ID) VALUES ('BPM3', 'BPM3U', 'BPM3A'), ('BPM3', 'BPM3U', 'BPM3B'), ('BPM3', 'BPM3U', 'BPM3C')")
-        Sql("INSERT INTO CODE_LIST (CLANG_ID, CCLASS_ID, CCODE, CNAME) VALUES ('B3', 'LANGUAGE', 'EN', 'English'), ('B3', 'LANGUAGE', 'ID', 'Indonesian')")
+        Sql("INSERT INTO LANGUAGE (CLANG_ID, CLANG_NAME) VALUES ('BPM3EN', 'English'), ('BPM3ID', 'Indonesian')")
         Sql("INSERT INTO ACTIVITY_APPROVAL (CCOMPANY_ID, CAPPROVAL_CODE, LACTIVE) VALUES ('BPM3', 'ACTIVE', 1), ('BPM3', 'INACTIVE', 0)")
         Dim List = Function(pcCall As String, paContext As String()) Rows(Of IBPM00100StreamingService, BPM00100StreamDTO)(pcCall, paContext)
 
         Assert.Equal({"BPM3B", "BPM3C"}, List("GET_PROPERTY_LIST", {"CUSER_ID", "BPM3U", "LACTIVE", "True", "LINACTIVE", "True"}).Select(Function(r) r.CPROPERTY_ID))
         Assert.Equal({"BPM3A"}, List("GET_PROPERTY_LIST", {"CUSER_ID", "BPM3U", "CPROPERTY_ID", "BPM3A", "LNEW", "True"}).Select(Function(r) r.CPROPERTY_ID))
-        Assert.Equal({"English", "Indonesian"}, List("GetCmbLanguage", {"CLANG_ID", "B3"}).Select(Function(r) r.CNAME))
+        Assert.Equal({"English", "Indonesian"}, List("GetCmbLanguage", {"CLANG_ID", "BPM3EN"}).Where(Function(r) r.CCODE.StartsWith("BPM3")).Select(Function(r) r.CNAME))
         Assert.True(List("Check_RSP_ACTIVITY_VALIDITY", {"CCOMPANY_ID", "BPM3", "CACTION", "ACTIVE"}).Single().LNEED_APPROVAL)
         Assert.False(List("Check_RSP_ACTIVITY_VALIDITY", {"CCOMPANY_ID", "BPM3", "CACTION", "INACTIVE"}).Single().LNEED_APPROVAL)
     End Sub

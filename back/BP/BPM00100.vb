@@ -81,10 +81,9 @@ Namespace BPM00100Back
                 "OR (@LACTIVE AND P.CSTATUS = 'ACTIVE') OR (@LINACTIVE AND P.CSTATUS = 'INACTIVE')) ORDER BY P.CPROPERTY_ID", poEntity)
         End Function
 
-        ''' <summary>The languages (CODE_LIST class LANGUAGE), named in the language CLANG_ID.</summary>
+        ''' <summary>The languages (table LANGUAGE); each has one name, so CLANG_ID, the caller's language, selects nothing.</summary>
         Public Function GetCmbLanguage(poEntity As BPM00100DTO) As List(Of BPM00100Common.BPM00100StreamDTO)
-            Return DbHelper.Query(Of BPM00100Common.BPM00100StreamDTO)(
-                "SELECT CCODE, CNAME FROM CODE_LIST WHERE CLANG_ID = @CLANG_ID AND CCLASS_ID = 'LANGUAGE' ORDER BY CCODE", poEntity)
+            Return DbHelper.Query(Of BPM00100Common.BPM00100StreamDTO)("SELECT CLANG_ID AS CCODE, CLANG_NAME AS CNAME FROM LANGUAGE ORDER BY CLANG_ID", Nothing)
         End Function
 
         ''' <summary>One row: whether the activity needs approval in the company (it has an active approval entry).</summary>
