@@ -27,6 +27,9 @@ Public Module Program
 
         Dim loBinding As New BasicHttpBinding With {.MaxReceivedMessageSize = Integer.MaxValue, .MaxBufferSize = Integer.MaxValue,
             .ReaderQuotas = Xml.XmlDictionaryReaderQuotas.Max}
+        ' Mono's WCF keeps a pool thread waiting at every endpoint (and help page), and the pool grows by about two threads a
+        ' second: until it holds them all no request is answered. Let it hold them, and serve no help pages.
+        Threading.ThreadPool.SetMaxThreads(1000, 1000)
         Dim loHosts As New List(Of ServiceHost)
         For Each loType In GetType(Program).Assembly.GetTypes().Where(Function(t) t.IsClass AndAlso Not t.IsAbstract)
             Dim loContracts = loType.GetInterfaces().Where(Function(i) i.IsDefined(GetType(ServiceContractAttribute), False)).ToList()
@@ -37,6 +40,7 @@ Public Module Program
             For Each loContract In loContracts
                 loHost.AddServiceEndpoint(loContract, loBinding, "")
             Next
+            loHost.Description.Behaviors.Find(Of Description.ServiceDebugBehavior)().HttpHelpPageEnabled = False
             loHost.Open()
             loHosts.Add(loHost)
         Next

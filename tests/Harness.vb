@@ -49,7 +49,8 @@ Public Module Harness
 
     ''' <summary>A client of the contract T of the service class pcClass, for plain calls.</summary>
     Public Function Client(Of T)(pcClass As String) As T
-        Dim loBinding As New BasicHttpBinding With {.MaxReceivedMessageSize = Integer.MaxValue}
+        ' The first calls wait while the host's thread pool grows (see Program.Start).
+        Dim loBinding As New BasicHttpBinding With {.MaxReceivedMessageSize = Integer.MaxValue, .SendTimeout = TimeSpan.FromMinutes(5)}
         Return New ChannelFactory(Of T)(loBinding, BaseAddress() & pcClass & ".svc").CreateChannel()
     End Function
 
