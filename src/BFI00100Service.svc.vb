@@ -7,7 +7,7 @@ Imports R_BackEnd
 ''' Streaming endpoints for the booking inquiry screen. No method takes arguments: inputs arrive
 ''' as named streaming context values, and rows go back as one chunked message.
 ''' </summary>
-Public Class BFI00100StreamingService
+Partial Public Class BFI00100StreamingService
     Implements IBFI00100StreamingService
 
     ''' <summary>

@@ -1,7 +1,7 @@
 Imports BFT00100Back
 Imports R_Common
 
-Public Class BFT00100Service
+Partial Public Class BFT00100Service
     Implements IBFT00100Service
 
     Public Sub Svc_R_Delete(poEntity As BFT00100DTO) Implements IBFT00100Service.Svc_R_Delete
@@ -9,7 +9,21 @@ Public Class BFT00100Service
     End Sub
 
     Public Function Svc_R_GetRecord(poEntity As BFT00100DTO) As BFT00100DTO Implements IBFT00100Service.Svc_R_GetRecord
+        Dim loEx As New R_Exception
+        Dim lo_Result As BFT00100DTO
+        Dim loCls As New BFT00100Cls()
 
+        lo_Result = Nothing
+
+        Try
+            lo_Result = loCls.R_GetRecord(poEntity)
+        Catch ex As Exception
+            loEx.Add(ex)
+        End Try
+
+        loEx.ConvertAndThrowToServiceExceptionIfErrors()
+
+        Return lo_Result
     End Function
 
     Public Function Svc_R_Save(poEntity As BFT00100DTO, poCRUDMode As eCRUDMode) As BFT00100DTO Implements IBFT00100Service.Svc_R_Save

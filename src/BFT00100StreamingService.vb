@@ -8,7 +8,7 @@ Imports System.ServiceModel.Channels
 ''' Every operation reads its inputs from the streaming context rather than parameters. A list
 ''' result is chunked and streamed, and errors come back as a service fault.
 ''' </summary>
-Public Class BFT00100StreamingService
+Partial Public Class BFT00100StreamingService
     Implements IBFT00100StreamingService
 
     Public Function getBookingList() As Message Implements IBFT00100StreamingService.getBookingList

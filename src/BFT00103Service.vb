@@ -5,7 +5,7 @@ Imports BFT00100Back
 ''' Each operation hands its work to BFT00103CLS. Any fault is collected in R_Exception and
 ''' raised as a service exception after the Try, so a raw exception never leaves the service.
 ''' </summary>
-Public Class BFT00103Service
+Partial Public Class BFT00103Service
     Implements IBFT00103Service
 
     ''' <summary>
