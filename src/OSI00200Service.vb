@@ -93,7 +93,7 @@ Public Class OSI00200StreamingService
             With loParam
                 .CCOMPANY_ID = R_Utility.R_GetStreamingContext("CCOMPANY_ID")
                 .CPROPERTY_ID = R_Utility.R_GetStreamingContext("CPROPERTY_ID")
-                .CLANG_ID = R_Utility.R_GetStreamingContext("CFILTER")
+                .CFILTER = R_Utility.R_GetStreamingContext("CFILTER")
             End With
 
             loListReturn = loCls.GetCmbVendor(loParam)

@@ -10,7 +10,7 @@ Imports OSM00100Common
 Public Class OSM00102Service
     Implements IOSM00102Service
 
-    Public Sub Svc_R_Delete(ByVal poEntity As OSM00102DTO) Implements IOSM00102Service.R_Delete
+    Public Sub Svc_R_Delete(ByVal poEntity As OSM00102DTO) Implements IOSM00102Service.Svc_R_Delete
         Dim loException As New R_Exception
         Dim loCls As New OSM00102CLS()
 
@@ -25,7 +25,7 @@ Public Class OSM00102Service
         loException.ConvertAndThrowToServiceExceptionIfErrors()
     End Sub
 
-    Public Function Svc_R_GetRecord(ByVal poEntity As OSM00102DTO) As OSM00102DTO Implements IOSM00102Service.R_GetRecord
+    Public Function Svc_R_GetRecord(ByVal poEntity As OSM00102DTO) As OSM00102DTO Implements IOSM00102Service.Svc_R_GetRecord
         Dim loException As New R_Exception
         Dim loCls As New OSM00102CLS()
         Dim loResult As OSM00102DTO = Nothing
@@ -44,7 +44,7 @@ Public Class OSM00102Service
     ''' <summary>
     ''' poCRUDMode is passed through unchanged. OSM00102CLS decides from it how to save.
     ''' </summary>
-    Public Function Svc_R_Save(ByVal poEntity As OSM00102DTO, ByVal poCRUDMode As R_Common.eCRUDMode) As OSM00102DTO Implements IOSM00102Service.R_Save
+    Public Function Svc_R_Save(ByVal poEntity As OSM00102DTO, ByVal poCRUDMode As R_Common.eCRUDMode) As OSM00102DTO Implements IOSM00102Service.Svc_R_Save
         Dim loException As New R_Exception
         Dim loCls As New OSM00102CLS()
         Dim loResult As OSM00102DTO = Nothing

@@ -10,7 +10,7 @@ Imports OSM00100Common
 Public Class OSM00103Service
     Implements IOSM00103Service
 
-    Public Sub Svc_R_Delete(ByVal poEntity As OSM00103DTO) Implements IOSM00103Service.R_Delete
+    Public Sub Svc_R_Delete(ByVal poEntity As OSM00103DTO) Implements IOSM00103Service.Svc_R_Delete
 
     End Sub
 
@@ -18,7 +18,7 @@ Public Class OSM00103Service
     ''' Errors from the lookup are collected, not thrown, and raised together as one service
     ''' fault after the Try block.
     ''' </summary>
-    Public Function Svc_R_GetRecord(ByVal poEntity As OSM00103DTO) As OSM00103DTO Implements IOSM00103Service.R_GetRecord
+    Public Function Svc_R_GetRecord(ByVal poEntity As OSM00103DTO) As OSM00103DTO Implements IOSM00103Service.Svc_R_GetRecord
         Dim loException As New R_Exception
         Dim loCls As New OSM00103CLS()
         Dim loResult As OSM00103DTO = Nothing
@@ -36,7 +36,7 @@ Public Class OSM00103Service
         Return loResult
     End Function
 
-    Public Function Svc_R_Save(ByVal poEntity As OSM00103DTO, ByVal poCRUDMode As R_Common.eCRUDMode) As OSM00103DTO Implements IOSM00103Service.R_Save
+    Public Function Svc_R_Save(ByVal poEntity As OSM00103DTO, ByVal poCRUDMode As R_Common.eCRUDMode) As OSM00103DTO Implements IOSM00103Service.Svc_R_Save
         Dim loException As New R_Exception
         Dim loCls As New OSM00103CLS()
         Dim loResult As OSM00103DTO = Nothing

@@ -19,7 +19,7 @@ Public Class OSR00100StreamingService : Implements IOSR00100StreamingService
 
         Try
             With loProfileDTO
-                .CCOMPANY_ID = R_Utility.R_GetStreamingContext("CPROPERTY_ID")
+                .CCOMPANY_ID = R_Utility.R_GetStreamingContext("CCOMPANY_ID")
                 .CUSER_LOGIN = R_Utility.R_GetStreamingContext("CUSER_LOGIN")
             End With
 
