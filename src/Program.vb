@@ -34,12 +34,18 @@ Public Module Program
             loContracts = loContracts.Where(Function(c) Not loContracts.Any(Function(o) o IsNot c AndAlso c.IsAssignableFrom(o))).ToList()
             If loContracts.Count = 0 Then Continue For
             Dim loHost As New ServiceHost(loType, New Uri(poSettings("BaseAddress") & loType.Name & ".svc"))
+            ' No help page: under Mono each page is one more listener waiting on a thread of the pool.
+            loHost.Description.Behaviors.Find(Of Description.ServiceDebugBehavior)().HttpHelpPageEnabled = False
             For Each loContract In loContracts
                 loHost.AddServiceEndpoint(loContract, loBinding, "")
             Next
-            loHost.Open()
             loHosts.Add(loHost)
         Next
+        ' Under Mono each host keeps a thread of the pool waiting for its requests; past its minimum the pool grows so slowly
+        ' that the first calls would time out.
+        Threading.ThreadPool.SetMaxThreads(1000, 1000)
+        Threading.ThreadPool.SetMinThreads(loHosts.Count * 2, 4)
+        loHosts.ForEach(Sub(h) h.Open())
         Return loHosts
     End Function
 
