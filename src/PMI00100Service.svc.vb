@@ -28,15 +28,15 @@ Public Class PMI00100Service
     End Function
 
 #Region "CRUD"
-    Public Sub Svc_R_Delete(poEntity As PMI00100DTO) Implements IPMI00100Service.R_Delete
+    Public Sub Svc_R_Delete(poEntity As PMI00100DTO) Implements IPMI00100Service.Svc_R_Delete
 
     End Sub
 
-    Public Function Svc_R_GetRecord(poEntity As PMI00100DTO) As PMI00100DTO Implements IPMI00100Service.R_GetRecord
+    Public Function Svc_R_GetRecord(poEntity As PMI00100DTO) As PMI00100DTO Implements IPMI00100Service.Svc_R_GetRecord
 
     End Function
 
-    Public Function Svc_R_Save(poEntity As PMI00100DTO, poCRUDMode As eCRUDMode) As PMI00100DTO Implements IPMI00100Service.R_Save
+    Public Function Svc_R_Save(poEntity As PMI00100DTO, poCRUDMode As eCRUDMode) As PMI00100DTO Implements IPMI00100Service.Svc_R_Save
 
     End Function
 #End Region

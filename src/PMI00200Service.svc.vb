@@ -26,15 +26,15 @@ Public Class PMI00200Service
     End Function
 
 #Region "CRUD"
-    Public Sub Svc_R_Delete(poEntity As PMI00200DTO) Implements IPMI00200Service.R_Delete
+    Public Sub Svc_R_Delete(poEntity As PMI00200DTO) Implements IPMI00200Service.Svc_R_Delete
 
     End Sub
 
-    Public Function Svc_R_GetRecord(poEntity As PMI00200DTO) As PMI00200DTO Implements IPMI00200Service.R_GetRecord
+    Public Function Svc_R_GetRecord(poEntity As PMI00200DTO) As PMI00200DTO Implements IPMI00200Service.Svc_R_GetRecord
 
     End Function
 
-    Public Function Svc_R_Save(poEntity As PMI00200DTO, poCRUDMode As eCRUDMode) As PMI00200DTO Implements IPMI00200Service.R_Save
+    Public Function Svc_R_Save(poEntity As PMI00200DTO, poCRUDMode As eCRUDMode) As PMI00200DTO Implements IPMI00200Service.Svc_R_Save
 
     End Function
 #End Region

@@ -12,7 +12,7 @@ Imports PMI00200Back
 ''' R_BackGlobalVar.CHUNK_SIZE and written into one Message, which is tagged with the operation's
 ''' own name.
 ''' </summary>
-Public Class PMI00200StreamingService
+Partial Public Class PMI00200StreamingService
     Implements IPMI00200StreamingService
 
     Function GetCmbPackageCategory() As ServiceModel.Channels.Message Implements IPMI00200StreamingService.GetCmbPackageCategory
@@ -258,49 +258,6 @@ Public Class PMI00200StreamingService
 
         Return loRtn
 
-    End Function
-
-    Public Function getPackageInReport() As System.ServiceModel.Channels.Message Implements IPMI00200StreamingService.getPackageInReport
-        Dim loEx As New R_Exception
-        Dim loPMI00200Cls As PMI00200CLS
-        Dim larrResult As List(Of Byte())
-        Dim loRtn As ServiceModel.Channels.Message = Nothing
-        Dim larrEntity As List(Of PMI00200CommonDTO)
-        Dim loRequest As PMI00200DTO
-        loPMI00200Cls = New PMI00200CLS()
-        loRequest = New PMI00200DTO
-
-        Try
-            ' The report reads only the property, tower, date, status and date option keys. The
-            ' floor, lobby, type, position, category and unit group filters used by
-            ' GetGridHeaderList stay unset on this request.
-            With loRequest
-                .CCOMPANY_ID = CType(R_Utility.R_GetStreamingContext(ContextConstant.CCOMPANY_ID), String)
-                .CPROPERTY_ID = CType(R_Utility.R_GetStreamingContext(ContextConstant.CPROPERTY_ID), String)
-                .CFROM_TOWER = CType(R_Utility.R_GetStreamingContext(ContextConstant.CFROM_TOWER), String)
-                .CTO_TOWER = CType(R_Utility.R_GetStreamingContext(ContextConstant.CTO_TOWER), String)
-                .CFROM_DATE = CType(R_Utility.R_GetStreamingContext(ContextConstant.CFROM_DATE), String)
-                .CTO_DATE = CType(R_Utility.R_GetStreamingContext(ContextConstant.CTO_DATE), String)
-                .CTRX_STATUS_CODE = CType(R_Utility.R_GetStreamingContext(ContextConstant.CTRX_STATUS_CODE), String)
-                .LUSE_DATE = CType(R_Utility.R_GetStreamingContext(ContextConstant.LUSE_DATE), Boolean)
-                .CDATE_OPTION = CType(R_Utility.R_GetStreamingContext(ContextConstant.CDATE_OPTION), String)
-            End With
-
-            larrEntity = loPMI00200Cls.getPackageInReport(loRequest)
-
-            If larrEntity IsNot Nothing Then
-                larrResult = R_Utility.R_GetChunkData(larrEntity, R_BackGlobalVar.CHUNK_SIZE)
-                loRtn = R_StreamUtility(Of Byte()).WriteToMessage(larrResult.AsEnumerable, "getPackageInReport")
-            End If
-        Catch ex As Exception
-            loEx.Add(ex)
-        End Try
-
-        ' As in the other operations, a caught error is thrown here, so no report Message is
-        ' returned alongside it.
-        loEx.ConvertAndThrowToServiceExceptionIfErrors()
-
-        Return loRtn
     End Function
 
 End Class

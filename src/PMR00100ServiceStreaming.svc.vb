@@ -10,7 +10,7 @@ Public Class PMR00100StreamingService
     Implements IPMR00100StreamingService
 
     ''' <summary>
-    ''' This reads CPROPERTY_ID and CUSER_LOGIN but no company id, unlike the PMI00200 property
+    ''' This reads CCOMPANY_ID and CUSER_LOGIN, like the PMI00200 property
     ''' list.
     ''' </summary>
     Public Function GetCmbProperty() As System.ServiceModel.Channels.Message Implements IPMR00100StreamingService.GetCmbProperty
@@ -23,7 +23,7 @@ Public Class PMR00100StreamingService
 
         Try
             With loParameter
-                .CPROPERTY_ID = R_Utility.R_GetStreamingContext("CPROPERTY_ID")
+                .CCOMPANY_ID = R_Utility.R_GetStreamingContext("CCOMPANY_ID")
                 .CUSER_LOGIN = R_Utility.R_GetStreamingContext("CUSER_LOGIN")
 
             End With
