@@ -41,11 +41,20 @@ Public Module Program
             Next
             loHosts.Add(loHost)
         Next
-        ' Under Mono each host keeps a thread of the pool waiting for its requests; past its minimum the pool grows so slowly
-        ' that the first calls would time out.
+        ' Under Mono each host waits for its channel and for its requests on two threads of the pool, and the pool starts
+        ' only some ten threads a second: the start returns once every host has them (or after a second a host), so that
+        ' first calls don't time out.
         Threading.ThreadPool.SetMaxThreads(1000, 1000)
-        Threading.ThreadPool.SetMinThreads(loHosts.Count * 2, 4)
+        Threading.ThreadPool.SetMinThreads(loHosts.Count * 3, 4)
         loHosts.ForEach(Sub(h) h.Open())
+        Dim lnMax, lnFree, lnIo As Integer
+        Threading.ThreadPool.GetMaxThreads(lnMax, lnIo)
+        Dim ldUntil = Date.Now.AddSeconds(loHosts.Count)
+        Do
+            Threading.ThreadPool.GetAvailableThreads(lnFree, lnIo)
+            If lnMax - lnFree >= loHosts.Count * 2 OrElse Date.Now > ldUntil Then Exit Do
+            Threading.Thread.Sleep(100)
+        Loop
         Return loHosts
     End Function
 
