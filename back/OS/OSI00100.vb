@@ -15,14 +15,10 @@ Namespace OSI00100Back
 
     ''' <summary>One product CPRODUCT_ID that vendor CVENDOR_ID sells at property CPROPERTY_ID; also the lists' filter.</summary>
     Public Class OSI00100DTO
-        Public Property CCOMPANY_ID As String
-        Public Property CPROPERTY_ID As String
-        Public Property CVENDOR_ID As String
+        Inherits OSVendorFilter
         Public Property CPRODUCT_ID As String
         Public Property CPRODUCT_NAME As String
         Public Property NPRICE As Decimal
-        Public Property CUSER_LOGIN As String
-        Public Property CFILTER As String
     End Class
 
     Public Class OSI00100CLS

@@ -16,11 +16,7 @@ Namespace OSI00200Back
 
     ''' <summary>The lists' filter; as the answer of GetImageFromStorage, one stored image.</summary>
     Public Class OSI00200DTO
-        Public Property CCOMPANY_ID As String
-        Public Property CUSER_LOGIN As String
-        Public Property CPROPERTY_ID As String
-        Public Property CVENDOR_ID As String
-        Public Property CFILTER As String
+        Inherits OSVendorFilter
         Public Property CSTORAGE_ID As String
         Public Property OIMAGE As Byte()
     End Class

@@ -1,5 +1,15 @@
 Namespace IXVEVIKBack
 
+    ''' <summary>The filter of the vendor and ordering programs' lists: the user's properties, a property's vendors (narrowed by
+    ''' CFILTER), a vendor's products, orders and setup.</summary>
+    Public Class OSVendorFilter
+        Public Property CCOMPANY_ID As String
+        Public Property CUSER_LOGIN As String
+        Public Property CPROPERTY_ID As String
+        Public Property CVENDOR_ID As String
+        Public Property CFILTER As String
+    End Class
+
     ''' <summary>The pick-lists the vendor and ordering programs (OSI, OSM, OSR) share, as CCODE / CNAME rows.</summary>
     Public Module OSLists
 

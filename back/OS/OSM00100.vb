@@ -19,13 +19,9 @@ Namespace OSM00100Back
 
     ''' <summary>The setup of vendor CVENDOR_ID at a property: the share of its revenue the property takes; also the lists' filter.</summary>
     Public Class OSM00100DTO
-        Public Property CCOMPANY_ID As String
-        Public Property CPROPERTY_ID As String
-        Public Property CVENDOR_ID As String
+        Inherits OSVendorFilter
         Public Property CVENDOR_NAME As String
         Public Property NREVENUE_SHARE_PCT As Decimal
-        Public Property CUSER_LOGIN As String
-        Public Property CFILTER As String
     End Class
 
     Public Class OSM00100CLS

@@ -20,14 +20,10 @@ Namespace OSR00100Back
 
     ''' <summary>The filter of the lists and of the report; periods are yyyyMM.</summary>
     Public Class OSR00100DTO
-        Public Property CCOMPANY_ID As String
-        Public Property CUSER_LOGIN As String
-        Public Property CPROPERTY_ID As String
-        Public Property CVENDOR_ID As String
+        Inherits OSVendorFilter
         Public Property CPERIOD_FROM As String
         Public Property CPERIOD_TO As String
         Public Property CTRANSACTION_STATUS As String
-        Public Property CFILTER As String
     End Class
 
     Public Class OSR00100CLS
