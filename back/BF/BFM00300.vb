@@ -105,7 +105,7 @@ Namespace BFM00300Back
         End Function
 
         Public Function GetCmbProperty(poEntity As BFM00300DTO) As List(Of BFM00300Common.ComboBoxDTO)
-            Return DbHelper.Query(Of BFM00300Common.ComboBoxDTO)(PROPERTY_LIST, poEntity)
+            Return DbHelper.Query(Of BFM00300Common.ComboBoxDTO)(BFData.PROPERTY_LIST, poEntity)
         End Function
 
         ''' <summary>The property's facilities with their icon and payment-method names in the language CLANG_ID.</summary>
