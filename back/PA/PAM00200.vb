@@ -139,7 +139,7 @@ Namespace PAM00200Back
         Public Function R_Save(poEntity As PAM00202DTO, poCRUDMode As eCRUDMode) As PAM00202DTO
             Return DbHelper.SaveRecord(poEntity, poCRUDMode, SELECT_LINE & BY_KEY,
                 "INSERT INTO PA_QUOTA_VEHICLE (CCOMPANY_ID, CPROPERTY_ID, CQUOTA_ID, CVEHICLE_TYPE, NQUOTA) VALUES (@CCOMPANY_ID, @CPROPERTY_ID, @CQUOTA_ID, @CVEHICLE_TYPE, @NQUOTA)",
-                "UPDATE PA_QUOTA_VEHICLE X SET NQUOTA = @NQUOTA " & BY_KEY)
+                "UPDATE PA_QUOTA_VEHICLE AS X SET NQUOTA = @NQUOTA " & BY_KEY)
         End Function
 
         Public Sub R_Delete(poEntity As PAM00202DTO)
