@@ -19,6 +19,9 @@ Public Module Program
     End Sub
 
     Public Function Start(poSettings As NameValueCollection) As List(Of ServiceHost)
+        ' Each open host holds a few pool threads waiting for requests: have them at hand, or the first calls wait for the pool to grow.
+        Threading.ThreadPool.SetMaxThreads(2000, 2000)
+        Threading.ThreadPool.SetMinThreads(1000, 1000)
         DbHelper.DatabaseFile = poSettings("DatabaseFile")
         R_BackEnd.R_MailMergeBack.TemplateFolder = poSettings("MailMergeFolder")
         Using loSchema As New IO.StreamReader(GetType(DbHelper).Assembly.GetManifestResourceStream("schema.sql"))
