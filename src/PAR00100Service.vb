@@ -79,13 +79,13 @@ End Class
 Public Class PAR00100Service
     Implements IPAR00100Service
 
-    Public Sub Svc_R_Delete(ByVal poEntity As PAR00100Back.PAR00100DTO) Implements IPAR00100Service.R_Delete
+    Public Sub Svc_R_Delete(ByVal poEntity As PAR00100Back.PAR00100DTO) Implements IPAR00100Service.Svc_R_Delete
     End Sub
 
-    Public Function Svc_R_GetRecord(ByVal poEntity As PAR00100Back.PAR00100DTO) As PAR00100Back.PAR00100DTO Implements IPAR00100Service.R_GetRecord
+    Public Function Svc_R_GetRecord(ByVal poEntity As PAR00100Back.PAR00100DTO) As PAR00100Back.PAR00100DTO Implements IPAR00100Service.Svc_R_GetRecord
     End Function
 
-    Public Function Svc_R_Save(ByVal poEntity As PAR00100Back.PAR00100DTO, ByVal poCRUDMode As R_Common.eCRUDMode) As PAR00100Back.PAR00100DTO Implements IPAR00100Service.R_Save
+    Public Function Svc_R_Save(ByVal poEntity As PAR00100Back.PAR00100DTO, ByVal poCRUDMode As R_Common.eCRUDMode) As PAR00100Back.PAR00100DTO Implements IPAR00100Service.Svc_R_Save
     End Function
 
 End Class

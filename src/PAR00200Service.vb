@@ -110,13 +110,13 @@ End Class
 Public Class PAR00200Service
     Implements IPAR00200Service
 
-    Public Sub Svc_R_Delete(ByVal poEntity As PAR00200Back.PAR00200DTO) Implements IPAR00200Service.R_Delete
+    Public Sub Svc_R_Delete(ByVal poEntity As PAR00200Back.PAR00200DTO) Implements IPAR00200Service.Svc_R_Delete
     End Sub
 
-    Public Function Svc_R_GetRecord(ByVal poEntity As PAR00200Back.PAR00200DTO) As PAR00200Back.PAR00200DTO Implements IPAR00200Service.R_GetRecord
+    Public Function Svc_R_GetRecord(ByVal poEntity As PAR00200Back.PAR00200DTO) As PAR00200Back.PAR00200DTO Implements IPAR00200Service.Svc_R_GetRecord
     End Function
 
-    Public Function Svc_R_Save(ByVal poEntity As PAR00200Back.PAR00200DTO, ByVal poCRUDMode As R_Common.eCRUDMode) As PAR00200Back.PAR00200DTO Implements IPAR00200Service.R_Save
+    Public Function Svc_R_Save(ByVal poEntity As PAR00200Back.PAR00200DTO, ByVal poCRUDMode As R_Common.eCRUDMode) As PAR00200Back.PAR00200DTO Implements IPAR00200Service.Svc_R_Save
     End Function
 
 End Class

@@ -189,13 +189,13 @@ End Class
 Public Class PAR00300Service
     Implements IPAR00300Service
 
-    Public Sub Svc_R_Delete(ByVal poEntity As PAR00300Back.PAR00300DTO) Implements IPAR00300Service.R_Delete
+    Public Sub Svc_R_Delete(ByVal poEntity As PAR00300Back.PAR00300DTO) Implements IPAR00300Service.Svc_R_Delete
     End Sub
 
-    Public Function Svc_R_GetRecord(ByVal poEntity As PAR00300Back.PAR00300DTO) As PAR00300Back.PAR00300DTO Implements IPAR00300Service.R_GetRecord
+    Public Function Svc_R_GetRecord(ByVal poEntity As PAR00300Back.PAR00300DTO) As PAR00300Back.PAR00300DTO Implements IPAR00300Service.Svc_R_GetRecord
     End Function
 
-    Public Function Svc_R_Save(ByVal poEntity As PAR00300Back.PAR00300DTO, ByVal poCRUDMode As R_Common.eCRUDMode) As PAR00300Back.PAR00300DTO Implements IPAR00300Service.R_Save
+    Public Function Svc_R_Save(ByVal poEntity As PAR00300Back.PAR00300DTO, ByVal poCRUDMode As R_Common.eCRUDMode) As PAR00300Back.PAR00300DTO Implements IPAR00300Service.Svc_R_Save
     End Function
 
 End Class

@@ -6,10 +6,10 @@ Imports PAT00100BACK
 ''' Request/response service: DTOs go in and out directly, with no streaming. Every method creates
 ''' its own PAT00100CLS, so no state is shared between calls.
 ''' </summary>
-Public Class PAT00100Service
+Partial Public Class PAT00100Service
     Implements IPAT00100Service
 
-    Public Sub Svc_R_Delete(ByVal poEntity As PAT00100Back.PAT00100DTO) Implements IPAT00100Service.R_Delete
+    Public Sub Svc_R_Delete(ByVal poEntity As PAT00100Back.PAT00100DTO) Implements IPAT00100Service.Svc_R_Delete
         Dim loExc As New R_Exception
         Dim loEx As PAT00100CLS
         loEx = New PAT00100CLS()
@@ -25,7 +25,7 @@ Public Class PAT00100Service
         loExc.ConvertAndThrowToServiceExceptionIfErrors()
     End Sub
 
-    Public Function Svc_R_GetRecord(ByVal poEntity As PAT00100DTO) As PAT00100DTO Implements IPAT00100Service.R_GetRecord
+    Public Function Svc_R_GetRecord(ByVal poEntity As PAT00100DTO) As PAT00100DTO Implements IPAT00100Service.Svc_R_GetRecord
         Dim loExc As New R_Exception
         Dim loEx As PAT00100Back.PAT00100CLS
         loEx = New PAT00100Back.PAT00100CLS()
@@ -42,7 +42,7 @@ Public Class PAT00100Service
         Return loResult
     End Function
 
-    Public Function Svc_R_Save(ByVal poEntity As PAT00100DTO, ByVal poCRUDMode As R_Common.eCRUDMode) As PAT00100DTO Implements IPAT00100Service.R_Save
+    Public Function Svc_R_Save(ByVal poEntity As PAT00100DTO, ByVal poCRUDMode As R_Common.eCRUDMode) As PAT00100DTO Implements IPAT00100Service.Svc_R_Save
         Dim loExc As New R_Exception
         Dim loEx As PAT00100Back.PAT00100CLS
         loEx = New PAT00100Back.PAT00100CLS()
