@@ -3,7 +3,7 @@ Imports R_BackEnd
 Imports System.ServiceModel.Channels
 Imports ACT00100Common
 Imports ACT00100Back
-Public Class ACT00100StreamingService
+Partial Public Class ACT00100StreamingService
     Implements IACT00100StreamingService
 
 

@@ -3,7 +3,7 @@ Imports R_BackEnd
 Imports System.ServiceModel.Channels
 Imports BCM00100Common
 Imports BCM00100Back
-Public Class BCM00100StreamingService
+Partial Public Class BCM00100StreamingService
     Implements IBCM00100StreamingService
 
     ''' <summary>

@@ -52,7 +52,7 @@ Public Class ACM00100Service
 
 End Class
 
-Public Class ACM00100StreamingService
+Partial Public Class ACM00100StreamingService
     Implements IACM00100StreamingService
 
     ''' <summary>
