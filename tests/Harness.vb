@@ -63,15 +63,28 @@ Public Module Harness
     ''' chunked reply into rows.
     ''' </summary>
     Public Function Stream(Of TContract, TRow)(pcClass As String, poCall As Func(Of TContract, Message), ParamArray paContext() As String) As List(Of TRow)
+        Dim laBytes = Rows(Of TContract, Byte())(pcClass, poCall, paContext).SelectMany(Function(c) c).ToArray()
+        Return DirectCast(New DataContractSerializer(GetType(List(Of TRow))).ReadObject(New MemoryStream(laBytes)), List(Of TRow))
+    End Function
+
+    ''' <summary>A streaming call whose reply carries the rows themselves, not chunked; paContext as for Stream.</summary>
+    Public Function Rows(Of TContract, TRow)(pcClass As String, poCall As Func(Of TContract, Message), ParamArray paContext() As String) As List(Of TRow)
         Dim loChannel = Client(Of TContract)(pcClass)
         Using New OperationContextScope(DirectCast(loChannel, IContextChannel))
             For lnIndex = 0 To paContext.Length - 1 Step 2
                 OperationContext.Current.OutgoingMessageHeaders.Add(
                     MessageHeader.CreateHeader(paContext(lnIndex), R_Utility.STREAMING_CONTEXT_NAMESPACE, paContext(lnIndex + 1)))
             Next
-            Dim laBytes = poCall(loChannel).GetBody(Of List(Of Byte()))().SelectMany(Function(c) c).ToArray()
-            Return DirectCast(New DataContractSerializer(GetType(List(Of TRow))).ReadObject(New MemoryStream(laBytes)), List(Of TRow))
+            Return poCall(loChannel).GetBody(Of List(Of TRow))()
         End Using
+    End Function
+
+    ''' <summary>Record maintenance through a record contract: adds poRecord, changes it with poEdit, saves it in edit mode and reads it back.</summary>
+    Public Function AddEditRead(Of T)(poClient As R_BackEnd.R_IServicebase(Of T), poRecord As T, poEdit As Action(Of T)) As T
+        poClient.Svc_R_Save(poRecord, eCRUDMode.AddMode)
+        poEdit(poRecord)
+        poClient.Svc_R_Save(poRecord, eCRUDMode.EditMode)
+        Return poClient.Svc_R_GetRecord(poRecord)
     End Function
 
 End Module
