@@ -4,13 +4,12 @@ Public Class AccessButtonTests
 
     <Fact>
     Public Sub ProgramsComeWithTheirButtons()
-        Sql("INSERT INTO PROGRAM (CPROGRAM_ID, CPROGRAM_NAME, LADD, LEDIT, LDELETE) VALUES ('ABT01', 'Cards', 1, 1, 0), ('ABT02', 'Report', 0, 0, 0)")
+        Sql("INSERT INTO MENU_PROGRAM (CCOMPANY_ID, CMENU_ID, CPROGRAM_ID, CPROGRAM_NAME, CBUTTON_ACCESS) VALUES " &
+            "('ABT1', 'M1', 'P2', 'Report', NULL), ('ABT1', 'M1', 'P1', 'Cards', 'ADD,EDIT')")
 
         Dim loPrograms = Rows(Of IAccessButtonService, ProgramDTO)("AccessButtonService", Function(c) c.getProgramList()).
-            Where(Function(r) r.CPROGRAM_ID.StartsWith("ABT")).ToList()
-        Assert.Equal({"Cards", "Report"}, loPrograms.Select(Function(r) r.CPROGRAM_NAME))
-        Assert.Equal({True, True, False}, {loPrograms(0).LADD, loPrograms(0).LEDIT, loPrograms(0).LDELETE})
-        Assert.False(loPrograms(1).LADD)
+            Where(Function(r) r.CCOMPANY_ID = "ABT1").ToList()
+        Assert.Equal({"Cards ADD,EDIT", "Report "}, loPrograms.Select(Function(r) $"{r.CPROGRAM_NAME} {r.CBUTTON_ACCESS}"))
     End Sub
 
 End Class

@@ -2,19 +2,20 @@ Imports IXVEVIKBack
 
 Namespace AccessButtonBack
 
-    ''' <summary>A program and the buttons (add, edit, delete) it may use.</summary>
+    ''' <summary>A program of a menu and the buttons its users may press (CBUTTON_ACCESS, as SAM01100 stores it).</summary>
     Public Class ProgramDTO
+        Public Property CCOMPANY_ID As String
+        Public Property CMENU_ID As String
         Public Property CPROGRAM_ID As String
         Public Property CPROGRAM_NAME As String
-        Public Property LADD As Boolean
-        Public Property LEDIT As Boolean
-        Public Property LDELETE As Boolean
+        Public Property CBUTTON_ACCESS As String
     End Class
 
     Public Class AccessButtonCls
 
         Public Function getProgramList() As List(Of ProgramDTO)
-            Return DbHelper.Query(Of ProgramDTO)("SELECT CPROGRAM_ID, CPROGRAM_NAME, LADD, LEDIT, LDELETE FROM PROGRAM ORDER BY CPROGRAM_ID", New Object)
+            Return DbHelper.Query(Of ProgramDTO)(
+                "SELECT CCOMPANY_ID, CMENU_ID, CPROGRAM_ID, CPROGRAM_NAME, CBUTTON_ACCESS FROM MENU_PROGRAM ORDER BY CCOMPANY_ID, CMENU_ID, CPROGRAM_ID", New Object)
         End Function
 
     End Class
