@@ -10,9 +10,9 @@ Public Class ACT00100Tests
     <Fact>
     Public Sub CardRequestIsSavedAndRead()
         Dim loRequest = AddEditRead(Client(Of IACT00100Service)("ACT00100Service"),
-                                    New ACT00100DTO With {.CCOMPANY_ID = "ACT1", .CPROPERTY_ID = "ACTP1", .CREQUEST_NO = "R001", .CBUILDING_ID = "B1",
-                                                          .CFLOOR_ID = "F1", .CUNIT_ID = "U01", .CTENANT_ID = "T1", .ICARD_TYPE = 1, .NCARD_PRICE = 20D},
-                                    Sub(r) r.CCARD_NO = "C100")
+            New ACT00100DTO With {.CCOMPANY_ID = "ACT1", .CPROPERTY_ID = "ACTP1", .CREQUEST_NO = "R001", .CBUILDING_ID = "B1",
+            .CFLOOR_ID = "F1", .CUNIT_ID = "U01", .CTENANT_ID = "T1", .ICARD_TYPE = 1, .NCARD_PRICE = 20D},
+            Sub(r) r.CCARD_NO = "C100")
         Assert.Equal("C100", loRequest.CCARD_NO)
         Assert.Equal({"T1", "1", "20"}, {loRequest.CTENANT_ID, CStr(loRequest.ICARD_TYPE), CStr(loRequest.NCARD_PRICE)})
     End Sub
@@ -35,11 +35,11 @@ Public Class ACT00100Tests
         Sql("INSERT INTO CODE_LIST (CLANG_ID, CCLASS_ID, CCODE, CNAME) VALUES ('ACT', 'PAYMENT_TYPE', 'CASH', 'Cash')")
 
         Assert.Equal({"Mall"}, Stream(Of IACT00100StreamingService, ComboBoxDTO)("ACT00100StreamingService", Function(c) c.GetCmbProperty(),
-                                                                             "CCOMPANY_ID", "ACT3", "CUSER_ID", "U1").Select(Function(r) r.CNAME))
+            "CCOMPANY_ID", "ACT3", "CUSER_ID", "U1").Select(Function(r) r.CNAME))
         Assert.Equal({"Ann"}, Stream(Of IACT00100StreamingService, ACT00100CommonDTO)("ACT00100StreamingService", Function(c) c.GetCmbTenant(),
-                                                                                  Context("ACTP3")).Select(Function(r) r.CNAME))
+            Context("ACTP3")).Select(Function(r) r.CNAME))
         Assert.Equal({"Cash"}, Stream(Of IACT00100StreamingService, ComboBoxDTO)("ACT00100StreamingService", Function(c) c.getCmbPaymentType(),
-                                                                              "CLANG_ID", "ACT").Select(Function(r) r.CNAME))
+            "CLANG_ID", "ACT").Select(Function(r) r.CNAME))
     End Sub
 
     <Fact>
@@ -51,7 +51,7 @@ Public Class ACT00100Tests
             "('ACT5', 'ACTP5', 'R5', 'B1', 'F1', 'U02', 'T1', 1, 'C9', NULL)")
 
         Dim loCards = Stream(Of IACT00100StreamingService, ACT00100CommonDTO)("ACT00100StreamingService", Function(c) c.GetCmbReplacementCardNo(),
-                                                                             Context("ACTP5", "ICARD_TYPE", "1"))
+            Context("ACTP5", "ICARD_TYPE", "1"))
         Assert.Equal({"C1", "C3"}, loCards.Select(Function(r) r.CCODE))
         Assert.Equal("Ann", loCards(0).CNAME)
     End Sub
