@@ -83,4 +83,12 @@ Public Module Harness
         End Using
     End Function
 
+    ''' <summary>Record maintenance through a record contract: adds poRecord, changes it with poEdit, saves it in edit mode and reads it back.</summary>
+    Public Function AddEditRead(Of T)(poClient As R_BackEnd.R_IServicebase(Of T), poRecord As T, poEdit As Action(Of T)) As T
+        poClient.Svc_R_Save(poRecord, eCRUDMode.AddMode)
+        poEdit(poRecord)
+        poClient.Svc_R_Save(poRecord, eCRUDMode.EditMode)
+        Return poClient.Svc_R_GetRecord(poRecord)
+    End Function
+
 End Module
