@@ -27,9 +27,6 @@ Public Module Program
 
         Dim loBinding As New BasicHttpBinding With {.MaxReceivedMessageSize = Integer.MaxValue, .MaxBufferSize = Integer.MaxValue,
             .ReaderQuotas = Xml.XmlDictionaryReaderQuotas.Max}
-        ' Mono's WCF keeps a pool thread waiting at every endpoint (and help page), and the pool grows by about two threads a
-        ' second: until it holds them all no request is answered. Let it hold them, and serve no help pages.
-        Threading.ThreadPool.SetMaxThreads(1000, 1000)
         Dim loHosts As New List(Of ServiceHost)
         For Each loType In GetType(Program).Assembly.GetTypes().Where(Function(t) t.IsClass AndAlso Not t.IsAbstract)
             Dim loContracts = loType.GetInterfaces().Where(Function(i) i.IsDefined(GetType(ServiceContractAttribute), False)).ToList()
@@ -37,13 +34,27 @@ Public Module Program
             loContracts = loContracts.Where(Function(c) Not loContracts.Any(Function(o) o IsNot c AndAlso c.IsAssignableFrom(o))).ToList()
             If loContracts.Count = 0 Then Continue For
             Dim loHost As New ServiceHost(loType, New Uri(poSettings("BaseAddress") & loType.Name & ".svc"))
+            ' No help page: under Mono each page is one more listener waiting on a thread of the pool.
+            loHost.Description.Behaviors.Find(Of Description.ServiceDebugBehavior)().HttpHelpPageEnabled = False
             For Each loContract In loContracts
                 loHost.AddServiceEndpoint(loContract, loBinding, "")
             Next
-            loHost.Description.Behaviors.Find(Of Description.ServiceDebugBehavior)().HttpHelpPageEnabled = False
-            loHost.Open()
             loHosts.Add(loHost)
         Next
+        ' Under Mono each host waits for its channel and for its requests on two threads of the pool, and the pool starts
+        ' only some ten threads a second: the start returns once every host has them (or after a second a host), so that
+        ' first calls don't time out.
+        Threading.ThreadPool.SetMaxThreads(1000, 1000)
+        Threading.ThreadPool.SetMinThreads(loHosts.Count * 3, 4)
+        loHosts.ForEach(Sub(h) h.Open())
+        Dim lnMax, lnFree, lnIo As Integer
+        Threading.ThreadPool.GetMaxThreads(lnMax, lnIo)
+        Dim ldUntil = Date.Now.AddSeconds(loHosts.Count)
+        Do
+            Threading.ThreadPool.GetAvailableThreads(lnFree, lnIo)
+            If lnMax - lnFree >= loHosts.Count * 2 OrElse Date.Now > ldUntil Then Exit Do
+            Threading.Thread.Sleep(100)
+        Loop
         Return loHosts
     End Function
 

@@ -49,8 +49,7 @@ Public Module Harness
 
     ''' <summary>A client of the contract T of the service class pcClass, for plain calls.</summary>
     Public Function Client(Of T)(pcClass As String) As T
-        ' The first calls wait while the host's thread pool grows (see Program.Start).
-        Dim loBinding As New BasicHttpBinding With {.MaxReceivedMessageSize = Integer.MaxValue, .SendTimeout = TimeSpan.FromMinutes(5)}
+        Dim loBinding As New BasicHttpBinding With {.MaxReceivedMessageSize = Integer.MaxValue}
         Return New ChannelFactory(Of T)(loBinding, BaseAddress() & pcClass & ".svc").CreateChannel()
     End Function
 
@@ -82,6 +81,14 @@ Public Module Harness
             Next
             Return poCall(loChannel)
         End Using
+    End Function
+
+    ''' <summary>Record maintenance through a record contract: adds poRecord, changes it with poEdit, saves it in edit mode and reads it back.</summary>
+    Public Function AddEditRead(Of T)(poClient As R_BackEnd.R_IServicebase(Of T), poRecord As T, poEdit As Action(Of T)) As T
+        poClient.Svc_R_Save(poRecord, eCRUDMode.AddMode)
+        poEdit(poRecord)
+        poClient.Svc_R_Save(poRecord, eCRUDMode.EditMode)
+        Return poClient.Svc_R_GetRecord(poRecord)
     End Function
 
 End Module

@@ -31,9 +31,9 @@ Public Class LookUpTests
 
     <Fact>
     Public Sub FacilitiesAndVenuesAreAllOrOnlyTheActiveOnes()
-        Sql("INSERT INTO BF_FACILITY (CCOMPANY_ID, CPROPERTY_ID, CFACILITY_CODE, CFACILITY_NAME, LACTIVE) VALUES ('LK2', 'LKP3', 'POOL', 'Pool', 1), ('LK2', 'LKP3', 'GYM', 'Gym', 0)")
-        Sql("INSERT INTO BF_VENUE (CCOMPANY_ID, CPROPERTY_ID, CFACILITY_CODE, CVENUE_CODE, CVENUE_NAME, LACTIVE) VALUES " &
-            "('LK2', 'LKP3', 'POOL', 'V1', 'Main pool', 1), ('LK2', 'LKP3', 'POOL', 'V2', 'Kids pool', 0), ('LK2', 'LKP3', 'GYM', 'V3', 'Hall', 1)")
+        Sql("INSERT INTO BF_FACILITY (CPROPERTY_ID, CFACILITY_CODE, CFACILITY_NAME, LACTIVE) VALUES ('LKP3', 'POOL', 'Pool', 1), ('LKP3', 'GYM', 'Gym', 0)")
+        Sql("INSERT INTO BF_VENUE (CPROPERTY_ID, CFACILITY_CODE, CVENUE_CODE, CVENUE_NAME, LACTIVE) VALUES " &
+            "('LKP3', 'POOL', 'V1', 'Main pool', 1), ('LKP3', 'POOL', 'V2', 'Kids pool', 0), ('LKP3', 'GYM', 'V3', 'Hall', 1)")
 
         Dim loAll = LookUp(Of LookUpFacilityListDTO)(Function(c) c.getLookUpFacility(), "CPROPERTY_ID", "LKP3")
         Assert.Equal({"GYM", "POOL"}, loAll.Select(Function(r) r.CFACILITY_ID))

@@ -63,7 +63,7 @@ Namespace BFM00100Back
         End Function
 
         Public Function GetCmbProperty(poEntity As BFM00100DTO) As List(Of BFM00100Common.BFM00100CommonDTO)
-            Return DbHelper.Query(Of BFM00100Common.BFM00100CommonDTO)(PROPERTY_LIST, poEntity)
+            Return DbHelper.Query(Of BFM00100Common.BFM00100CommonDTO)(BFData.PROPERTY_LIST, poEntity)
         End Function
 
     End Class

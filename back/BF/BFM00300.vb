@@ -66,8 +66,8 @@ Namespace BFM00300Back
 
         Public Function R_Save(poEntity As BFM00300DTO, poCRUDMode As eCRUDMode) As BFM00300DTO
             Return DbHelper.SaveRecord(poEntity, poCRUDMode, SELECT_RECORD & "WHERE " & BY_KEY,
-                "INSERT INTO BF_FACILITY (CCOMPANY_ID, CPROPERTY_ID, CFACILITY_CODE, CFACILITY_NAME, CICON_CODE, CPAYMENT_METHOD, NVAT_PERCENTAGE, LACTIVE) " &
-                "VALUES (@CCOMPANY_ID, @CPROPERTY_ID, @CFACILITY_CODE, @CFACILITY_NAME, @CICON_CODE, @CPAYMENT_METHOD, @NVAT_PERCENTAGE, @LACTIVE)",
+                "INSERT INTO BF_FACILITY (CPROPERTY_ID, CFACILITY_CODE, CFACILITY_NAME, CICON_CODE, CPAYMENT_METHOD, NVAT_PERCENTAGE, LACTIVE) " &
+                "VALUES (@CPROPERTY_ID, @CFACILITY_CODE, @CFACILITY_NAME, @CICON_CODE, @CPAYMENT_METHOD, @NVAT_PERCENTAGE, @LACTIVE)",
                 "UPDATE BF_FACILITY SET CFACILITY_NAME = @CFACILITY_NAME, CICON_CODE = @CICON_CODE, CPAYMENT_METHOD = @CPAYMENT_METHOD, " &
                 "NVAT_PERCENTAGE = @NVAT_PERCENTAGE, LACTIVE = @LACTIVE WHERE " & BY_KEY)
         End Function
@@ -105,7 +105,7 @@ Namespace BFM00300Back
         End Function
 
         Public Function GetCmbProperty(poEntity As BFM00300DTO) As List(Of BFM00300Common.ComboBoxDTO)
-            Return DbHelper.Query(Of BFM00300Common.ComboBoxDTO)(PROPERTY_LIST, poEntity)
+            Return DbHelper.Query(Of BFM00300Common.ComboBoxDTO)(BFData.PROPERTY_LIST, poEntity)
         End Function
 
         ''' <summary>The property's facilities with their icon and payment-method names in the language CLANG_ID.</summary>

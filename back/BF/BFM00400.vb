@@ -58,7 +58,7 @@ Namespace BFM00400Back
         End Function
 
         Public Function GetCmbProperty(poEntity As BFM00400DTO) As List(Of BFM00400Common.ComboBoxDTO)
-            Return DbHelper.Query(Of BFM00400Common.ComboBoxDTO)(PROPERTY_LIST, poEntity)
+            Return DbHelper.Query(Of BFM00400Common.ComboBoxDTO)(BFData.PROPERTY_LIST, poEntity)
         End Function
 
         Public Function GetCmbPaymentGateway(poEntity As BFM00400DTO) As List(Of BFM00400Common.ComboBoxDTO)
