@@ -34,25 +34,27 @@ Public Module Program
             loContracts = loContracts.Where(Function(c) Not loContracts.Any(Function(o) o IsNot c AndAlso c.IsAssignableFrom(o))).ToList()
             If loContracts.Count = 0 Then Continue For
             Dim loHost As New ServiceHost(loType, New Uri(poSettings("BaseAddress") & loType.Name & ".svc"))
-            ' No help page: under Mono each page is one more listener waiting on a thread of the pool.
+            ' Under Mono a help page is one more listener waiting on a thread of the pool, and so is each further channel
+            ' the host would accept; one HTTP channel carries every call.
             loHost.Description.Behaviors.Find(Of Description.ServiceDebugBehavior)().HttpHelpPageEnabled = False
+            loHost.Description.Behaviors.Add(New Description.ServiceThrottlingBehavior With {.MaxConcurrentSessions = 1})
             For Each loContract In loContracts
                 loHost.AddServiceEndpoint(loContract, loBinding, "")
             Next
             loHosts.Add(loHost)
         Next
-        ' Under Mono each host waits for its channel and for its requests on two threads of the pool, and the pool starts
-        ' only some ten threads a second: the start returns once every host has them (or after a second a host), so that
-        ' first calls don't time out.
+        ' Under Mono each host waits for its requests on a thread of the pool, and the pool starts only a few threads a
+        ' second: the start returns once every host has its thread (or after a second a host), so that first calls don't
+        ' time out.
         Threading.ThreadPool.SetMaxThreads(1000, 1000)
-        Threading.ThreadPool.SetMinThreads(loHosts.Count * 3, 4)
+        Threading.ThreadPool.SetMinThreads(loHosts.Count * 2, 4)
         loHosts.ForEach(Sub(h) h.Open())
         Dim lnMax, lnFree, lnIo As Integer
         Threading.ThreadPool.GetMaxThreads(lnMax, lnIo)
         Dim ldUntil = Date.Now.AddSeconds(loHosts.Count)
         Do
             Threading.ThreadPool.GetAvailableThreads(lnFree, lnIo)
-            If lnMax - lnFree >= loHosts.Count * 2 OrElse Date.Now > ldUntil Then Exit Do
+            If lnMax - lnFree >= loHosts.Count OrElse Date.Now > ldUntil Then Exit Do
             Threading.Thread.Sleep(100)
         Loop
         Return loHosts
