@@ -30,6 +30,22 @@ Namespace IXVEVIKBack
             Return loCmd
         End Function
 
+        ''' <summary>The properties of company @CCOMPANY_ID that user @CUSER_ID sees, as CCODE / CNAME.</summary>
+        Public Const USER_PROPERTY_LIST As String =
+            "SELECT P.CPROPERTY_ID AS CCODE, P.CPROPERTY_NAME AS CNAME FROM PROPERTY P JOIN USER_PROPERTY U ON U.CCOMPANY_ID = P.CCOMPANY_ID " &
+            "AND U.CPROPERTY_ID = P.CPROPERTY_ID WHERE P.CCOMPANY_ID = @CCOMPANY_ID AND U.CUSER_ID = @CUSER_ID ORDER BY P.CPROPERTY_ID"
+
+        ''' <summary>The same, or every property of the company when no @CUSER_ID is given.</summary>
+        Public Const COMPANY_PROPERTY_LIST As String =
+            "SELECT P.CPROPERTY_ID AS CCODE, P.CPROPERTY_NAME AS CNAME FROM PROPERTY P WHERE P.CCOMPANY_ID = @CCOMPANY_ID AND (@CUSER_ID IS NULL OR EXISTS " &
+            "(SELECT 1 FROM USER_PROPERTY U WHERE U.CCOMPANY_ID = P.CCOMPANY_ID AND U.CUSER_ID = @CUSER_ID AND U.CPROPERTY_ID = P.CPROPERTY_ID)) ORDER BY P.CPROPERTY_ID"
+
+        ''' <summary>The code set pcClass of CODE_LIST in the language pcLangId, as CCODE / CNAME.</summary>
+        Public Shared Function CodeList(Of T As New)(pcClass As String, pcLangId As String) As List(Of T)
+            Return Query(Of T)("SELECT CCODE, CNAME FROM CODE_LIST WHERE CLANG_ID = @CLANG_ID AND CCLASS_ID = @CCLASS_ID ORDER BY CCODE",
+                               New With {.CLANG_ID = pcLangId, .CCLASS_ID = pcClass})
+        End Function
+
         ''' <summary>Runs a statement (or a script when poParam is Nothing) and returns the rows it changed.</summary>
         Public Shared Function Execute(pcSql As String, Optional poParam As Object = Nothing) As Integer
             Using loConn = Open(), loCmd = Command(loConn, pcSql, poParam)

@@ -65,9 +65,7 @@ Namespace ACT00100Back
 
         ''' <summary>The company's properties the user may see.</summary>
         Public Function GetCmbProperty(poEntity As ACT00100DTO) As List(Of ACT00100Common.ComboBoxDTO)
-            Return DbHelper.Query(Of ACT00100Common.ComboBoxDTO)(
-                "SELECT P.CPROPERTY_ID AS CCODE, P.CPROPERTY_NAME AS CNAME FROM PROPERTY P JOIN USER_PROPERTY U ON U.CCOMPANY_ID = P.CCOMPANY_ID " &
-                "AND U.CPROPERTY_ID = P.CPROPERTY_ID WHERE P.CCOMPANY_ID = @CCOMPANY_ID AND U.CUSER_ID = @CUSER_ID ORDER BY P.CPROPERTY_ID", poEntity)
+            Return DbHelper.Query(Of ACT00100Common.ComboBoxDTO)(DbHelper.USER_PROPERTY_LIST, poEntity)
         End Function
 
         ''' <summary>The tenants of the unit.</summary>
@@ -86,8 +84,7 @@ Namespace ACT00100Back
         End Function
 
         Public Function getCmbPaymentType(poEntity As ACT00100DTO) As List(Of ACT00100Common.ComboBoxDTO)
-            Return DbHelper.Query(Of ACT00100Common.ComboBoxDTO)(
-                "SELECT CCODE, CNAME FROM CODE_LIST WHERE CLANG_ID = @CLANG_ID AND CCLASS_ID = 'PAYMENT_TYPE' ORDER BY CCODE", poEntity)
+            Return DbHelper.CodeList(Of ACT00100Common.ComboBoxDTO)("PAYMENT_TYPE", poEntity.CLANG_ID)
         End Function
 
     End Class

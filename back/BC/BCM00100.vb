@@ -44,8 +44,7 @@ Namespace BCM00100Back
         End Function
 
         Public Function getCmbPaymentType(poEntity As BCM00100DTO) As List(Of BCM00100Common.BCM00100CommonDTO)
-            Return DbHelper.Query(Of BCM00100Common.BCM00100CommonDTO)(
-                "SELECT CCODE, CNAME FROM CODE_LIST WHERE CLANG_ID = @CLANG_ID AND CCLASS_ID = 'PAYMENT_TYPE' ORDER BY CCODE", poEntity)
+            Return DbHelper.CodeList(Of BCM00100Common.BCM00100CommonDTO)("PAYMENT_TYPE", poEntity.CLANG_ID)
         End Function
 
     End Class

@@ -54,9 +54,7 @@ Namespace BCM00200Back
 
         ''' <summary>The company's properties the user may see.</summary>
         Public Function GetPropertyList(poEntity As BCM00200DTO) As List(Of BCM00200Common.BCM00200CommonDTO)
-            Return DbHelper.Query(Of BCM00200Common.BCM00200CommonDTO)(
-                "SELECT P.CPROPERTY_ID AS CCODE, P.CPROPERTY_NAME AS CNAME FROM PROPERTY P JOIN USER_PROPERTY U ON U.CCOMPANY_ID = P.CCOMPANY_ID " &
-                "AND U.CPROPERTY_ID = P.CPROPERTY_ID WHERE P.CCOMPANY_ID = @CCOMPANY_ID AND U.CUSER_ID = @CUSER_ID ORDER BY P.CPROPERTY_ID", poEntity)
+            Return DbHelper.Query(Of BCM00200Common.BCM00200CommonDTO)(DbHelper.USER_PROPERTY_LIST, poEntity)
         End Function
 
     End Class

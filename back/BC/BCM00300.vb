@@ -48,8 +48,7 @@ Namespace BCM00300Back
         End Function
 
         Public Function getCmbCardType(poEntity As BCM00300DTO) As List(Of BCM00300Common.BCM00300CommonDTO)
-            Return DbHelper.Query(Of BCM00300Common.BCM00300CommonDTO)(
-                "SELECT CCODE, CNAME FROM CODE_LIST WHERE CLANG_ID = @CLANG_ID AND CCLASS_ID = 'CARD_TYPE' ORDER BY CCODE", poEntity)
+            Return DbHelper.CodeList(Of BCM00300Common.BCM00300CommonDTO)("CARD_TYPE", poEntity.CLANG_ID)
         End Function
 
         ''' <summary>All the company's properties.</summary>

@@ -62,7 +62,7 @@ Namespace BFI00100Back
         End Function
 
         Public Function GetCmbProperty(poEntity As BFI00100DTO) As List(Of BFI00100Common.ComboBoxDTO)
-            Return DbHelper.Query(Of BFI00100Common.ComboBoxDTO)(BFData.PROPERTY_LIST, poEntity)
+            Return DbHelper.Query(Of BFI00100Common.ComboBoxDTO)(DbHelper.COMPANY_PROPERTY_LIST, poEntity)
         End Function
 
     End Class

@@ -59,11 +59,11 @@ Namespace BFM00100Back
         End Function
 
         Public Function GetCmbPaymentGateway(pcLangId As String) As List(Of BFM00100Common.BFM00100CommonDTO)
-            Return DbHelper.Query(Of BFM00100Common.BFM00100CommonDTO)(PAYMENT_GATEWAY_LIST, New With {.CLANG_ID = pcLangId})
+            Return DbHelper.CodeList(Of BFM00100Common.BFM00100CommonDTO)("BF_PAYMENT_GATEWAY", pcLangId)
         End Function
 
         Public Function GetCmbProperty(poEntity As BFM00100DTO) As List(Of BFM00100Common.BFM00100CommonDTO)
-            Return DbHelper.Query(Of BFM00100Common.BFM00100CommonDTO)(BFData.PROPERTY_LIST, poEntity)
+            Return DbHelper.Query(Of BFM00100Common.BFM00100CommonDTO)(DbHelper.COMPANY_PROPERTY_LIST, poEntity)
         End Function
 
     End Class

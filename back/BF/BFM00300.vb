@@ -100,12 +100,11 @@ Namespace BFM00300Back
         End Function
 
         Public Function GetCmbPaymentMethod(pcLangId As String) As List(Of BFM00300Common.ComboBoxDTO)
-            Return DbHelper.Query(Of BFM00300Common.ComboBoxDTO)(
-                "SELECT CCODE, CNAME FROM CODE_LIST WHERE CLANG_ID = @CLANG_ID AND CCLASS_ID = 'BF_PAYMENT_METHOD' ORDER BY CCODE", New With {.CLANG_ID = pcLangId})
+            Return DbHelper.CodeList(Of BFM00300Common.ComboBoxDTO)("BF_PAYMENT_METHOD", pcLangId)
         End Function
 
         Public Function GetCmbProperty(poEntity As BFM00300DTO) As List(Of BFM00300Common.ComboBoxDTO)
-            Return DbHelper.Query(Of BFM00300Common.ComboBoxDTO)(BFData.PROPERTY_LIST, poEntity)
+            Return DbHelper.Query(Of BFM00300Common.ComboBoxDTO)(DbHelper.COMPANY_PROPERTY_LIST, poEntity)
         End Function
 
         ''' <summary>The property's facilities with their icon and payment-method names in the language CLANG_ID.</summary>

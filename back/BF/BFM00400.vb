@@ -58,11 +58,11 @@ Namespace BFM00400Back
         End Function
 
         Public Function GetCmbProperty(poEntity As BFM00400DTO) As List(Of BFM00400Common.ComboBoxDTO)
-            Return DbHelper.Query(Of BFM00400Common.ComboBoxDTO)(BFData.PROPERTY_LIST, poEntity)
+            Return DbHelper.Query(Of BFM00400Common.ComboBoxDTO)(DbHelper.COMPANY_PROPERTY_LIST, poEntity)
         End Function
 
         Public Function GetCmbPaymentGateway(poEntity As BFM00400DTO) As List(Of BFM00400Common.ComboBoxDTO)
-            Return DbHelper.Query(Of BFM00400Common.ComboBoxDTO)(PAYMENT_GATEWAY_LIST, poEntity)
+            Return DbHelper.CodeList(Of BFM00400Common.ComboBoxDTO)("BF_PAYMENT_GATEWAY", poEntity.CLANG_ID)
         End Function
 
         Public Function getConfigList(poEntity As BFM00400DTO) As List(Of BFM00400Common.BFM00400CommonDTO)

@@ -22,7 +22,7 @@ Namespace BFR00100Back
 
         Public Function getProperty(poEntity As BFR00100DTO) As List(Of BFR00100Common.BFR00100CommonDTO)
             Return DbHelper.Query(Of BFR00100Common.BFR00100CommonDTO)(
-                "SELECT CCODE AS CPROPERTY_ID, CNAME AS CPROPERTY_NAME FROM (" & BFData.PROPERTY_LIST & ")", poEntity)
+                "SELECT CCODE AS CPROPERTY_ID, CNAME AS CPROPERTY_NAME FROM (" & DbHelper.COMPANY_PROPERTY_LIST & ")", poEntity)
         End Function
 
         Public Function getFacilityList(poEntity As BFR00100DTO) As List(Of BFR00100Common.BFR00100CommonDTO)

@@ -27,7 +27,7 @@ Namespace BFR00200Back
     Public Class BFR00200CLS
 
         Public Function GetCmbProperty(poEntity As BFR00200DTO) As List(Of BFR00200Common.ComboBoxDTO)
-            Return DbHelper.Query(Of BFR00200Common.ComboBoxDTO)(BFData.PROPERTY_LIST, poEntity)
+            Return DbHelper.Query(Of BFR00200Common.ComboBoxDTO)(DbHelper.COMPANY_PROPERTY_LIST, poEntity)
         End Function
 
         Public Function getFacilityList(poEntity As BFR00200DTO) As List(Of BFR00200Common.BFR00200CommonDTO)

@@ -25,7 +25,7 @@ Namespace BFR00300Back
     Public Class BFR00300CLS
 
         Public Function GetCmbProperty(poEntity As BFR00300DTO) As List(Of BFR00300Common.ComboBoxDTO)
-            Return DbHelper.Query(Of BFR00300Common.ComboBoxDTO)(BFData.PROPERTY_LIST, poEntity)
+            Return DbHelper.Query(Of BFR00300Common.ComboBoxDTO)(DbHelper.COMPANY_PROPERTY_LIST, poEntity)
         End Function
 
         Public Function getFacilityList(poEntity As BFR00300DTO) As List(Of BFR00300Common.BFR00300CommonDTO)

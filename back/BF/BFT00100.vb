@@ -43,7 +43,7 @@ Namespace BFT00100Back
         End Function
 
         Public Function GetCmbProperty(poEntity As BFT00100DTO) As List(Of BFT00100Common.ComboBoxDTO)
-            Return DbHelper.Query(Of BFT00100Common.ComboBoxDTO)(BFData.PROPERTY_LIST, poEntity)
+            Return DbHelper.Query(Of BFT00100Common.ComboBoxDTO)(DbHelper.COMPANY_PROPERTY_LIST, poEntity)
         End Function
 
         Public Function getCmbFacilityList4(poEntity As BFT00100DTO) As List(Of BFT00100Common.BFT00100CommonDTO)

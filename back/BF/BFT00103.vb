@@ -94,8 +94,7 @@ Namespace BFT00100Back
         End Function
 
         Public Function getPaymentTypeList(pcLangId As String) As List(Of BFT00100Common.ComboBoxDTO)
-            Return DbHelper.Query(Of BFT00100Common.ComboBoxDTO)(
-                "SELECT CCODE, CNAME FROM CODE_LIST WHERE CLANG_ID = @CLANG_ID AND CCLASS_ID = 'BF_PAYMENT_METHOD' ORDER BY CCODE", New BFT00103DTO With {.CLANG_ID = pcLangId})
+            Return DbHelper.CodeList(Of BFT00100Common.ComboBoxDTO)("BF_PAYMENT_METHOD", pcLangId)
         End Function
 
         Public Function getTenantList(poEntity As BFT00103DTO) As List(Of BFT00100Common.BFT00100CommonDTO)

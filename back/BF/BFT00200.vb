@@ -87,7 +87,7 @@ Namespace BFT00200Back
         End Function
 
         Public Function GetCmbProperty(poEntity As BFT00200DTO) As List(Of BFT00200Common.ComboBoxDTO)
-            Return DbHelper.Query(Of BFT00200Common.ComboBoxDTO)(BFData.PROPERTY_LIST, poEntity)
+            Return DbHelper.Query(Of BFT00200Common.ComboBoxDTO)(DbHelper.COMPANY_PROPERTY_LIST, poEntity)
         End Function
 
         Public Function getCmbFacilityList(poEntity As BFT00200DTO) As List(Of BFT00200Common.BFT00200CommonDTO)

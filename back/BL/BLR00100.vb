@@ -45,9 +45,7 @@ Namespace BLR00100Back
 
         ''' <summary>The company's properties the user sees.</summary>
         Public Function GetCmbProperty(poParam As BLR00100DTO) As List(Of ComboboxDTO)
-            Return DbHelper.Query(Of ComboboxDTO)("SELECT P.CPROPERTY_ID AS CCODE, P.CPROPERTY_NAME AS CNAME FROM PROPERTY P JOIN USER_PROPERTY U " &
-                "ON U.CCOMPANY_ID = P.CCOMPANY_ID AND U.CPROPERTY_ID = P.CPROPERTY_ID WHERE P.CCOMPANY_ID = @CCOMPANY_ID AND U.CUSER_ID = @CUSER_ID " &
-                "ORDER BY P.CPROPERTY_ID", poParam)
+            Return DbHelper.Query(Of ComboboxDTO)(DbHelper.USER_PROPERTY_LIST, poParam)
         End Function
 
         Public Function getCmbBuilding(poParam As BLR00100DTO) As List(Of ComboboxDTO)

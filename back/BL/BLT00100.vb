@@ -188,8 +188,7 @@ Namespace BLT00100Back
 
         ''' <summary>A code set of CODE_LIST (BLR00100 lists some too); these lists are asked for without a language, so in English.</summary>
         Friend Shared Function CodeList(Of T As New)(pcClass As String) As List(Of T)
-            Return DbHelper.Query(Of T)("SELECT CCODE, CNAME FROM CODE_LIST WHERE CLANG_ID = @CLANG_ID AND CCLASS_ID = @CCLASS_ID ORDER BY CCODE",
-                                                  New With {.CLANG_ID = "EN", .CCLASS_ID = pcClass})
+            Return DbHelper.CodeList(Of T)(pcClass, "EN")
         End Function
 
     End Class

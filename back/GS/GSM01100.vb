@@ -22,8 +22,7 @@ Namespace GSM01100Back
     Public Class GSM01100CLS
 
         Public Function GetCmbModule(poEntity As GSM01100DTO) As List(Of GSM01100Common.GSM01100StreamDTO)
-            Return DbHelper.Query(Of GSM01100Common.GSM01100StreamDTO)(
-                "SELECT CCODE, CNAME FROM CODE_LIST WHERE CLANG_ID = @CLANG_ID AND CCLASS_ID = 'MODULE' ORDER BY CCODE", poEntity)
+            Return DbHelper.CodeList(Of GSM01100Common.GSM01100StreamDTO)("MODULE", poEntity.CLANG_ID)
         End Function
 
         ''' <summary>The transactions the property uses.</summary>
@@ -36,10 +35,7 @@ Namespace GSM01100Back
 
         ''' <summary>The properties the user sees (all of the company when no user is given).</summary>
         Public Function GetCmbProperty(poEntity As GSM01100DTO) As List(Of GSM01100Common.GSM01100StreamDTO)
-            Return DbHelper.Query(Of GSM01100Common.GSM01100StreamDTO)(
-                "SELECT P.CPROPERTY_ID AS CCODE, P.CPROPERTY_NAME AS CNAME FROM PROPERTY P WHERE P.CCOMPANY_ID = @CCOMPANY_ID " &
-                "AND (@CUSER_ID IS NULL OR EXISTS (SELECT 1 FROM USER_PROPERTY U WHERE U.CCOMPANY_ID = P.CCOMPANY_ID " &
-                "AND U.CUSER_ID = @CUSER_ID AND U.CPROPERTY_ID = P.CPROPERTY_ID)) ORDER BY P.CPROPERTY_ID", poEntity)
+            Return DbHelper.Query(Of GSM01100Common.GSM01100StreamDTO)(DbHelper.COMPANY_PROPERTY_LIST, poEntity)
         End Function
 
     End Class

@@ -38,8 +38,7 @@ Namespace OSM00100Back
 
         ''' <summary>The vendor-user roles (code class VENDOR_USER_ROLE) in language CLANG_ID.</summary>
         Public Function GetCmbUserRoleList(poParam As OSM00103DTO) As List(Of OSM00100Common.ComboBoxDTO)
-            Return DbHelper.Query(Of OSM00100Common.ComboBoxDTO)(
-                "SELECT CCODE, CNAME FROM CODE_LIST WHERE CLANG_ID = @CLANG_ID AND CCLASS_ID = 'VENDOR_USER_ROLE' ORDER BY CCODE", poParam)
+            Return DbHelper.CodeList(Of OSM00100Common.ComboBoxDTO)("VENDOR_USER_ROLE", poParam.CLANG_ID)
         End Function
 
     End Class

@@ -60,10 +60,6 @@ Namespace PAM00100Back
 
     Public Class PAM00100CLS
 
-        ''' <summary>The properties of the company that the user sees.</summary>
-        Friend Const PROPERTY_LIST As String =
-            "SELECT P.CPROPERTY_ID AS CCODE, P.CPROPERTY_NAME AS CNAME FROM PROPERTY P JOIN USER_PROPERTY U ON U.CCOMPANY_ID = P.CCOMPANY_ID " &
-            "AND U.CPROPERTY_ID = P.CPROPERTY_ID WHERE P.CCOMPANY_ID = @CCOMPANY_ID AND U.CUSER_ID = @CUSER_ID ORDER BY P.CPROPERTY_ID"
         ''' <summary>Rows X of the property CPROPERTY_ID, when the user CUSER_ID sees it.</summary>
         Friend Const USER_SEES As String =
             "JOIN USER_PROPERTY U ON U.CCOMPANY_ID = X.CCOMPANY_ID AND U.CPROPERTY_ID = X.CPROPERTY_ID AND U.CUSER_ID = @CUSER_ID " &
@@ -77,7 +73,7 @@ Namespace PAM00100Back
             "WHERE X.CCOMPANY_ID = @CCOMPANY_ID AND X.CPROPERTY_ID = @CPROPERTY_ID"
 
         Public Function GetCmbProperty(poParam As PAM00100DTO) As List(Of PAM00100Common.ComboboxDTO)
-            Return DbHelper.Query(Of PAM00100Common.ComboboxDTO)(PROPERTY_LIST, poParam)
+            Return DbHelper.Query(Of PAM00100Common.ComboboxDTO)(DbHelper.USER_PROPERTY_LIST, poParam)
         End Function
 
         Public Function R_GetRecord(poEntity As PAM00100DTO) As PAM00100DTO

@@ -92,7 +92,7 @@ Namespace PAM00200Back
         End Sub
 
         Public Function GetCmbProperty(poParam As PAM00200DTO) As List(Of PAM00200Common.ComboboxDTO)
-            Return DbHelper.Query(Of PAM00200Common.ComboboxDTO)(PAM00100CLS.PROPERTY_LIST, poParam)
+            Return DbHelper.Query(Of PAM00200Common.ComboboxDTO)(DbHelper.USER_PROPERTY_LIST, poParam)
         End Function
 
         Public Function getCmbVehicleType(poParam As PAM00200DTO) As List(Of PAM00200Common.ComboboxDTO)

@@ -30,7 +30,7 @@ Namespace PAR00100Back
     Public Class PAR00100CLS
 
         Public Function GetCmbProperty(poParam As PAR00100DTO) As List(Of PAR00100Common.ComboboxDTO)
-            Return DbHelper.Query(Of PAR00100Common.ComboboxDTO)(PAM00100CLS.PROPERTY_LIST, poParam)
+            Return DbHelper.Query(Of PAR00100Common.ComboboxDTO)(DbHelper.USER_PROPERTY_LIST, poParam)
         End Function
 
         Public Function getReport(poParam As PAR00100DTO) As List(Of PAR00100Common.PAR00100CommonDTO)

@@ -26,7 +26,7 @@ Namespace PAR00200Back
     Public Class PAR00200CLS
 
         Public Function GetCmbProperty(poParam As PAR00200DTO) As List(Of PAR00200Common.ComboboxDTO)
-            Return DbHelper.Query(Of PAR00200Common.ComboboxDTO)(PAM00100CLS.PROPERTY_LIST, poParam)
+            Return DbHelper.Query(Of PAR00200Common.ComboboxDTO)(DbHelper.USER_PROPERTY_LIST, poParam)
         End Function
 
         Public Function getCmbVehicleType(poParam As PAR00200DTO) As List(Of PAR00200Common.ComboboxDTO)

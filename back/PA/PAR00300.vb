@@ -38,7 +38,7 @@ Namespace PAR00300Back
     Public Class PAR00300CLS
 
         Public Function GetCmbProperty(poParam As PAR00300DTO) As List(Of PAR00300Common.ComboboxDTO)
-            Return DbHelper.Query(Of PAR00300Common.ComboboxDTO)(PAM00100CLS.PROPERTY_LIST, poParam)
+            Return DbHelper.Query(Of PAR00300Common.ComboboxDTO)(DbHelper.USER_PROPERTY_LIST, poParam)
         End Function
 
         ''' <summary>The vehicles registered for a month the dates reach, in the building, unit and tenant chosen.</summary>

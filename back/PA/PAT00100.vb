@@ -139,7 +139,7 @@ Namespace PAT00100Back
         End Function
 
         Public Function GetCmbProperty(poParam As PAT00100DTO) As List(Of PAT00100Common.ComboboxDTO)
-            Return DbHelper.Query(Of PAT00100Common.ComboboxDTO)(PAM00100CLS.PROPERTY_LIST, poParam)
+            Return DbHelper.Query(Of PAT00100Common.ComboboxDTO)(DbHelper.USER_PROPERTY_LIST, poParam)
         End Function
 
         ''' <summary>The property's vehicles, of the unit CUNIT_ID and the type CVEHICLE_TYPE when they are given.</summary>

@@ -27,11 +27,11 @@ Namespace PMI00100Back
         End Function
 
         Public Function GetCmbPackageCategory(pcLangId As String) As List(Of PMI00100Common.ComboBoxDTO)
-            Return DbHelper.Query(Of PMI00100Common.ComboBoxDTO)(PMPackage.CODE_LIST, New With {.CLANG_ID = pcLangId, .CCLASS_ID = "PACKAGE_CATEGORY"})
+            Return DbHelper.CodeList(Of PMI00100Common.ComboBoxDTO)("PACKAGE_CATEGORY", pcLangId)
         End Function
 
         Public Function GetCmbPackagePosition(pcLangId As String) As List(Of PMI00100Common.ComboBoxDTO)
-            Return DbHelper.Query(Of PMI00100Common.ComboBoxDTO)(PMPackage.CODE_LIST, New With {.CLANG_ID = pcLangId, .CCLASS_ID = "PACKAGE_POSITION"})
+            Return DbHelper.CodeList(Of PMI00100Common.ComboBoxDTO)("PACKAGE_POSITION", pcLangId)
         End Function
 
         Public Function GetCmbTower(pcPropertyId As String) As List(Of PMI00100Common.ComboBoxDTO)

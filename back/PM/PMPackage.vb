@@ -50,9 +50,6 @@ Namespace IXVEVIKBack
         Public Const TOWER_LIST As String =
             "SELECT CBUILDING_ID AS CCODE, CBUILDING_NAME AS CNAME FROM BUILDING WHERE CPROPERTY_ID = @CPROPERTY_ID ORDER BY CBUILDING_ID"
 
-        Public Const CODE_LIST As String =
-            "SELECT CCODE, CNAME FROM CODE_LIST WHERE CLANG_ID = @CLANG_ID AND CCLASS_ID = @CCLASS_ID ORDER BY CCODE"
-
         ''' <summary>The packages with their tower and unit, filtered by company, property, tower range, date and status.</summary>
         Public Const PACKAGES As String =
             "SELECT P.CPROPERTY_ID, P.CREFERENCE_NO, P.CBUILDING_ID, B.CBUILDING_NAME, P.CFLOOR_ID, P.CUNIT_ID, P.CLOBBY_ID, P.CCATEGORY_ID, " &
