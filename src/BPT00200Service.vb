@@ -10,10 +10,10 @@ Public Class BPT00200Service
     Implements IBPT00200Service
 
     ''' <summary>
-    ''' The Implements clause exposes this to clients as R_Delete. The Svc_ prefix is not part
-    ''' of the contract name.
+    ''' The Implements clause exposes this to clients as Svc_R_Delete, the name that
+    ''' R_IServicebase declares.
     ''' </summary>
-    Public Sub Svc_R_Delete(poEntity As BPT00200DTO) Implements IBPT00200Service.R_Delete
+    Public Sub Svc_R_Delete(poEntity As BPT00200DTO) Implements IBPT00200Service.Svc_R_Delete
         Dim loEx As New R_Exception
         Dim loBBData As New BPT00200CLS
 
@@ -26,7 +26,7 @@ Public Class BPT00200Service
         loEx.ConvertAndThrowToServiceExceptionIfErrors()
     End Sub
 
-    Public Function Svc_R_GetRecord(poEntity As BPT00200DTO) As BPT00200DTO Implements IBPT00200Service.R_GetRecord
+    Public Function Svc_R_GetRecord(poEntity As BPT00200DTO) As BPT00200DTO Implements IBPT00200Service.Svc_R_GetRecord
         Dim loEx As New R_Exception
         Dim loBBData As New BPT00200CLS
         Dim loRtn As BPT00200DTO = Nothing
@@ -45,7 +45,7 @@ Public Class BPT00200Service
     ''' poCRUDMode is passed to R_Save unchanged. This layer does not choose between add and
     ''' edit.
     ''' </summary>
-    Public Function Svc_R_Save(poEntity As BPT00200DTO, poCRUDMode As R_Common.eCRUDMode) As BPT00200DTO Implements IBPT00200Service.R_Save
+    Public Function Svc_R_Save(poEntity As BPT00200DTO, poCRUDMode As R_Common.eCRUDMode) As BPT00200DTO Implements IBPT00200Service.Svc_R_Save
         Dim loEx As New R_Exception
         Dim loBBData As New BPT00200CLS
         Dim loRtn As BPT00200DTO = Nothing
