@@ -4,22 +4,7 @@ Namespace BPI00100Common
 
     ''' <summary>A row of the e-form inquiry, or of the property or e-form type pick-list (CCODE / CNAME).</summary>
     Public Class BPI00100StreamDTO
-        Public Property CCOMPANY_ID As String
-        Public Property CPROPERTY_ID As String
-        Public Property CTRANSACTION_CODE As String
-        Public Property CTRANSACTION_NAME As String
-        Public Property CREFERENCE_NO As String
-        Public Property CREFERENCE_DATE As String
-        Public Property CTENANT_ID As String
-        Public Property CTENANT_NAME As String
-        Public Property CUNIT_ID As String
-        Public Property CDESCRIPTION As String
-        Public Property CTRANS_STATUS As String
-        Public Property CTRANS_STATUS_NAME As String
-        Public Property CWORK_STATUS As String
-        Public Property CWORK_STATUS_NAME As String
-        Public Property LTENANT_APPS As Boolean
-        Public Property CCREATE_BY As String
+        Inherits EFormInquiryRow
         Public Property CCODE As String
         Public Property CNAME As String
     End Class

@@ -9,22 +9,7 @@ Namespace BPR00100Common
 
     ''' <summary>A row of the e-form report (an e-form), of its sub-reports (a work step; an approval-log entry) or of a lookup (e-form, tenant, unit).</summary>
     Public Class BPR00100CommonDTO
-        Public Property CCOMPANY_ID As String
-        Public Property CPROPERTY_ID As String
-        Public Property CTRANSACTION_CODE As String
-        Public Property CTRANSACTION_NAME As String
-        Public Property CREFERENCE_NO As String
-        Public Property CREFERENCE_DATE As String
-        Public Property CTENANT_ID As String
-        Public Property CTENANT_NAME As String
-        Public Property CUNIT_ID As String
-        Public Property CDESCRIPTION As String
-        Public Property CTRANS_STATUS As String
-        Public Property CTRANS_STATUS_NAME As String
-        Public Property CWORK_STATUS As String
-        Public Property CWORK_STATUS_NAME As String
-        Public Property LTENANT_APPS As Boolean
-        Public Property CCREATE_BY As String
+        Inherits EFormInquiryRow
         Public Property CBUILDING_ID As String
         Public Property CFLOOR_ID As String
         Public Property CUNIT_NAME As String

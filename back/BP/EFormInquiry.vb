@@ -1,9 +1,28 @@
 Namespace IXVEVIKBack
 
+    ''' <summary>An e-form of a property (table EFORM) as the e-form inquiries (BPI00100, BPI00200) and report (BPR00100) list it.</summary>
+    Public Class EFormInquiryRow
+        Public Property CCOMPANY_ID As String
+        Public Property CPROPERTY_ID As String
+        Public Property CTRANSACTION_CODE As String
+        Public Property CTRANSACTION_NAME As String
+        Public Property CREFERENCE_NO As String
+        Public Property CREFERENCE_DATE As String
+        Public Property CTENANT_ID As String
+        Public Property CTENANT_NAME As String
+        Public Property CUNIT_ID As String
+        Public Property CDESCRIPTION As String
+        Public Property CTRANS_STATUS As String
+        Public Property CTRANS_STATUS_NAME As String
+        Public Property CWORK_STATUS As String
+        Public Property CWORK_STATUS_NAME As String
+        Public Property LTENANT_APPS As Boolean
+        Public Property CCREATE_BY As String
+    End Class
+
     ''' <summary>
-    ''' The reads the e-form inquiries (BPI00100, BPI00200) and report (BPR00100) share; their rows carry the columns of
-    ''' SelectEForms. A property is named by its id alone (the programs send no company); its e-form types are those of its
-    ''' company (EFORM_TRANSACTION), inactive ones too, as old e-forms may be of them.
+    ''' The reads the e-form inquiries and report share. A property is named by its id alone (the programs send no company);
+    ''' its e-form types are those of its company (EFORM_TRANSACTION), inactive ones too, as old e-forms may be of them.
     ''' </summary>
     Public Module EFormInquiry
 
