@@ -163,7 +163,7 @@ Namespace IXVEVIKBack
         End Function
 
         Public Function getTenantList(poEntity As TDTO) As List(Of TRow)
-            Return DbHelper.Query(Of TRow)("SELECT CTENANT_ID, CTENANT_NAME, CUNIT_ID FROM TENANT WHERE CPROPERTY_ID = @CPROPERTY_ID ORDER BY CTENANT_ID", poEntity)
+            Return DbHelper.Query(Of TRow)(EFORM_TENANT_LIST, poEntity)
         End Function
 
         ''' <summary>The program's e-forms of the property, when user CUSER_ID sees it; status names in CLANG_ID.</summary>
