@@ -121,6 +121,9 @@ Public Class BFTTests
 
         Dim loFee = loClient.getDefaultFeeVATAmount(loBooking)
         Assert.Equal({100D, 11D, 111D}, {loFee.NBOOKING_FEE, loFee.NVAT_AMOUNT, loFee.NTOTAL_AMOUNT})
+        loBooking.CBOOKING_END_TIME = "09:00"
+        loFee = loClient.getDefaultFeeVATAmount(loBooking)
+        Assert.Equal({50D, 5.5D, 55.5D}, {loFee.NBOOKING_FEE, loFee.NVAT_AMOUNT, loFee.NTOTAL_AMOUNT})
         Sql("UPDATE BF_VENUE SET LFREE_FACILITY = 1 WHERE CPROPERTY_ID = 'BFT6'")
         Assert.Equal(0D, loClient.getDefaultFeeVATAmount(loBooking).NTOTAL_AMOUNT)
         loBooking.CVENUE_CODE = "V9"
@@ -147,6 +150,17 @@ Public Class BFTTests
         loClient.doCancelBookingProcess(loBooking)
         Assert.Contains("Only a new or open", Fault(Sub() loClient.doCancelBookingProcess(loBooking)))
         Assert.Contains("Only a new or open", Fault(Sub() loClient.doRescheduleBookingProcess(loBooking)))
+    End Sub
+
+    <Fact>
+    Public Sub RescheduleSentWithoutTheVenueIsRefusedATimeTheStoredVenueHolds()
+        Venue("BFT12", {"B1", "20260301", "08:00", "09:00", "NEW"}, {"B2", "20260301", "10:00", "11:00", "OPEN"})
+        Dim loClient = Client(Of IBFT00103Service)("BFT00103Service")
+        Dim loMove = New BFT00103DTO With {.CPROPERTY_ID = "BFT12", .CBOOKING_NO = "B1", .CBOOKING_DATE = "20260301",
+                                           .CBOOKING_START_TIME = "10:00", .CBOOKING_END_TIME = "11:00"}
+
+        Assert.Contains("already booked", Fault(Sub() loClient.doRescheduleBookingProcess(loMove)))
+        Assert.Equal("08:00", loClient.Svc_R_GetRecord(loMove).CBOOKING_START_TIME)
     End Sub
 
     <Fact>

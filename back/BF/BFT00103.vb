@@ -49,7 +49,7 @@ Namespace BFT00100Back
         ''' </summary>
         Public Function getDefaultFeeVATAmount(poEntity As BFT00103DTO) As BFT00103DTO
             Dim loAmount = DbHelper.GetRecord(Of BFT00103DTO)(
-                "SELECT NBOOKING_FEE, ROUND(NBOOKING_FEE * NVAT / 100, 2) AS NVAT_AMOUNT, NBOOKING_FEE + ROUND(NBOOKING_FEE * NVAT / 100, 2) AS NTOTAL_AMOUNT " &
+                "SELECT NBOOKING_FEE, ROUND(NBOOKING_FEE * NVAT / 100.0, 2) AS NVAT_AMOUNT, NBOOKING_FEE + ROUND(NBOOKING_FEE * NVAT / 100.0, 2) AS NTOTAL_AMOUNT " &
                 "FROM (SELECT CASE WHEN V.LFREE_FACILITY = 1 THEN 0 ELSE IFNULL(F.NFEE_AMOUNT, 0) * (SELECT COUNT(*) FROM BF_VENUE_SLOT S " &
                 "WHERE S.CPROPERTY_ID = V.CPROPERTY_ID AND S.CFACILITY_CODE = V.CFACILITY_CODE AND S.CVENUE_CODE = V.CVENUE_CODE " &
                 "AND S.CSTART_TIME >= @CBOOKING_START_TIME AND S.CSTART_TIME < @CBOOKING_END_TIME) END AS NBOOKING_FEE, " &
@@ -72,8 +72,10 @@ Namespace BFT00100Back
                          "Only a new booking can be paid.", poEntity)
         End Sub
 
-        ''' <summary>Moves a new or open booking of the venue to CBOOKING_DATE, CBOOKING_START_TIME to CBOOKING_END_TIME, when that time is free.</summary>
+        ''' <summary>Moves a new or open booking to CBOOKING_DATE, CBOOKING_START_TIME to CBOOKING_END_TIME, when that time of its stored venue is free.</summary>
         Public Sub doRescheduleBookingProcess(poEntity As BFT00103DTO)
+            Dim loStored = R_GetRecord(poEntity)
+            poEntity.CFACILITY_CODE = loStored.CFACILITY_CODE : poEntity.CVENUE_CODE = loStored.CVENUE_CODE
             CheckVenueFree(poEntity)
             ChangeStatus("BF_BOOKING", BOOKING_KEY, "CBOOKING_DATE = @CBOOKING_DATE, CBOOKING_START_TIME = @CBOOKING_START_TIME, " &
                          "CBOOKING_END_TIME = @CBOOKING_END_TIME", "'NEW', 'OPEN'", "Only a new or open booking can be rescheduled.", poEntity)
