@@ -20,7 +20,7 @@ Public Class BFM00300StreamingService
         ' ConvertAndThrowToServiceExceptionIfErrors call below decides what the caller
         ' receives.
         Dim loEx As New R_Exception()
-        Dim loPayMethod As New BFM00300CLS()
+        Dim loCls As New BFM00300CLS()
         Dim lcLanguage As String
         Dim loResult As List(Of ComboBoxDTO)
         Dim loReturn As Message = Nothing
@@ -29,14 +29,14 @@ Public Class BFM00300StreamingService
             ' The language comes from the streaming context, not from a parameter, so the
             ' client must set CLANG_ID before calling.
             lcLanguage = CStr(R_Utility.R_GetStreamingContext("CLANG_ID"))
-            loResult = loPayMethod.GetCmbPaymentMethod(lcLanguage)
+            loResult = loCls.GetCmbPaymentMethod(lcLanguage)
 
             ' When the backend returns Nothing, no message is built and the method returns
             ' Nothing. An empty list still goes through chunking.
             If loResult IsNot Nothing Then
                 ' The result is split into byte-array chunks sized by
                 ' R_BackGlobalVar.CHUNK_SIZE, so a large list is not written as one block.
-                Dim loByteResult As List(Of Byte()) = CType(R_Utility.R_GetChunkData(Of ComboBoxDTO)(loResult, R_BackGlobalVar.CHUNK_SIZE), List(Of Byte()))
+                Dim loByteResult As List(Of Byte()) = R_Utility.R_GetChunkData(Of ComboBoxDTO)(loResult, R_BackGlobalVar.CHUNK_SIZE)
 
                 ' The message is labelled with this operation's own name, as in every other
                 ' method here, so keep the label in step when renaming.
@@ -61,7 +61,7 @@ Public Class BFM00300StreamingService
     ''' </summary>
     Public Function GetCmbProperty() As Message Implements IBFM00300StreamingService.GetCmbProperty
         Dim loEx As New R_Exception()
-        Dim loPayMethod As New BFM00300CLS()
+        Dim loCls As New BFM00300CLS()
         Dim loResult As List(Of ComboBoxDTO)
         Dim loReturn As Message = Nothing
         Dim loParam As New BFM00300DTO
@@ -72,10 +72,10 @@ Public Class BFM00300StreamingService
                 .CUSER_ID = CStr(R_Utility.R_GetStreamingContext("CUSER_ID"))
             End With
 
-            loResult = loPayMethod.GetCmbProperty(loParam)
+            loResult = loCls.GetCmbProperty(loParam)
 
             If loResult IsNot Nothing Then
-                Dim loByteResult As List(Of Byte()) = CType(R_Utility.R_GetChunkData(Of ComboBoxDTO)(loResult, R_BackGlobalVar.CHUNK_SIZE), List(Of Byte()))
+                Dim loByteResult As List(Of Byte()) = R_Utility.R_GetChunkData(Of ComboBoxDTO)(loResult, R_BackGlobalVar.CHUNK_SIZE)
 
                 loReturn = R_StreamUtility(Of Byte()).WriteToMessage(loByteResult.AsEnumerable, "GetCmbProperty")
             End If
@@ -94,7 +94,7 @@ Public Class BFM00300StreamingService
     ''' </summary>
     Public Function getFacilityList() As Message Implements IBFM00300StreamingService.getFacilityList
         Dim loEx As New R_Exception()
-        Dim loPayMethod As New BFM00300CLS()
+        Dim loCls As New BFM00300CLS()
         Dim loResult As List(Of BFM00300CommonDTO)
         Dim loReturn As Message = Nothing
         Dim loParam As New BFM00300DTO
@@ -105,10 +105,10 @@ Public Class BFM00300StreamingService
                 .CLANG_ID = CStr(R_Utility.R_GetStreamingContext("CLANG_ID"))
             End With
 
-            loResult = loPayMethod.getFacilityList(loParam)
+            loResult = loCls.getFacilityList(loParam)
 
             If loResult IsNot Nothing Then
-                Dim loByteResult As List(Of Byte()) = CType(R_Utility.R_GetChunkData(Of BFM00300CommonDTO)(loResult, R_BackGlobalVar.CHUNK_SIZE), List(Of Byte()))
+                Dim loByteResult As List(Of Byte()) = R_Utility.R_GetChunkData(Of BFM00300CommonDTO)(loResult, R_BackGlobalVar.CHUNK_SIZE)
 
                 loReturn = R_StreamUtility(Of Byte()).WriteToMessage(loByteResult.AsEnumerable, "getFacilityList")
             End If
@@ -127,7 +127,7 @@ Public Class BFM00300StreamingService
     ''' </summary>
     Public Function getBookingFeeList() As Message Implements IBFM00300StreamingService.getBookingFeeList
         Dim loEx As New R_Exception()
-        Dim loPayMethod As New BFM00302CLS()
+        Dim loCls As New BFM00302CLS()
         Dim loResult As List(Of BFM00300CommonDTO)
         Dim loReturn As Message = Nothing
         Dim loParam As New BFM00302DTO
@@ -139,10 +139,10 @@ Public Class BFM00300StreamingService
                 .CLANG_ID = CStr(R_Utility.R_GetStreamingContext("CLANG_ID"))
             End With
 
-            loResult = loPayMethod.getBookingFeeList(loParam)
+            loResult = loCls.getBookingFeeList(loParam)
 
             If loResult IsNot Nothing Then
-                Dim loByteResult As List(Of Byte()) = CType(R_Utility.R_GetChunkData(Of BFM00300CommonDTO)(loResult, R_BackGlobalVar.CHUNK_SIZE), List(Of Byte()))
+                Dim loByteResult As List(Of Byte()) = R_Utility.R_GetChunkData(Of BFM00300CommonDTO)(loResult, R_BackGlobalVar.CHUNK_SIZE)
 
                 loReturn = R_StreamUtility(Of Byte()).WriteToMessage(loByteResult.AsEnumerable, "getBookingFeeList")
             End If
@@ -161,7 +161,7 @@ Public Class BFM00300StreamingService
     ''' </summary>
     Public Function getCmbFacilityList() As Message Implements IBFM00300StreamingService.getCmbFacilityList
         Dim loEx As New R_Exception()
-        Dim loPayMethod As New BFM00302CLS()
+        Dim loCls As New BFM00302CLS()
         Dim loResult As List(Of ComboBoxDTO)
         Dim loReturn As Message = Nothing
         Dim loParam As New BFM00302DTO
@@ -172,10 +172,10 @@ Public Class BFM00300StreamingService
                 .CLANG_ID = CStr(R_Utility.R_GetStreamingContext("CLANG_ID"))
             End With
 
-            loResult = loPayMethod.getCmbFacilityList(loParam)
+            loResult = loCls.getCmbFacilityList(loParam)
 
             If loResult IsNot Nothing Then
-                Dim loByteResult As List(Of Byte()) = CType(R_Utility.R_GetChunkData(Of ComboBoxDTO)(loResult, R_BackGlobalVar.CHUNK_SIZE), List(Of Byte()))
+                Dim loByteResult As List(Of Byte()) = R_Utility.R_GetChunkData(Of ComboBoxDTO)(loResult, R_BackGlobalVar.CHUNK_SIZE)
 
                 loReturn = R_StreamUtility(Of Byte()).WriteToMessage(loByteResult.AsEnumerable, "getCmbFacilityList")
             End If
@@ -193,7 +193,7 @@ Public Class BFM00300StreamingService
     ''' </summary>
     Public Function getVenueList() As Message Implements IBFM00300StreamingService.getVenueList
         Dim loEx As New R_Exception()
-        Dim loPayMethod As New BFM00303CLS()
+        Dim loCls As New BFM00303CLS()
         Dim loResult As List(Of BFM00300CommonDTO)
         Dim loReturn As Message = Nothing
         Dim loParam As New BFM00303DTO
@@ -205,10 +205,10 @@ Public Class BFM00300StreamingService
                 .CLANG_ID = CStr(R_Utility.R_GetStreamingContext("CLANG_ID"))
             End With
 
-            loResult = loPayMethod.getVenueList(loParam)
+            loResult = loCls.getVenueList(loParam)
 
             If loResult IsNot Nothing Then
-                Dim loByteResult As List(Of Byte()) = CType(R_Utility.R_GetChunkData(Of BFM00300CommonDTO)(loResult, R_BackGlobalVar.CHUNK_SIZE), List(Of Byte()))
+                Dim loByteResult As List(Of Byte()) = R_Utility.R_GetChunkData(Of BFM00300CommonDTO)(loResult, R_BackGlobalVar.CHUNK_SIZE)
 
                 loReturn = R_StreamUtility(Of Byte()).WriteToMessage(loByteResult.AsEnumerable, "getVenueList")
             End If
@@ -227,7 +227,7 @@ Public Class BFM00300StreamingService
     ''' </summary>
     Public Function getCmbFacilityList4() As Message Implements IBFM00300StreamingService.getCmbFacilityList4
         Dim loEx As New R_Exception()
-        Dim loPayMethod As New BFM00304CLS()
+        Dim loCls As New BFM00304CLS()
         Dim loResult As List(Of BFM00300CommonDTO)
         Dim loReturn As Message = Nothing
         Dim loParam As New BFM00304DTO
@@ -238,10 +238,10 @@ Public Class BFM00300StreamingService
                 .CLANG_ID = CStr(R_Utility.R_GetStreamingContext("CLANG_ID"))
             End With
 
-            loResult = loPayMethod.getCmbFacilityList4(loParam)
+            loResult = loCls.getCmbFacilityList4(loParam)
 
             If loResult IsNot Nothing Then
-                Dim loByteResult As List(Of Byte()) = CType(R_Utility.R_GetChunkData(Of BFM00300CommonDTO)(loResult, R_BackGlobalVar.CHUNK_SIZE), List(Of Byte()))
+                Dim loByteResult As List(Of Byte()) = R_Utility.R_GetChunkData(Of BFM00300CommonDTO)(loResult, R_BackGlobalVar.CHUNK_SIZE)
 
                 loReturn = R_StreamUtility(Of Byte()).WriteToMessage(loByteResult.AsEnumerable, "getCmbFacilityList4")
             End If
@@ -260,7 +260,7 @@ Public Class BFM00300StreamingService
     ''' </summary>
     Public Function getCmbVenueList4() As Message Implements IBFM00300StreamingService.getCmbVenueList4
         Dim loEx As New R_Exception()
-        Dim loPayMethod As New BFM00304CLS()
+        Dim loCls As New BFM00304CLS()
         Dim loResult As List(Of BFM00300CommonDTO)
         Dim loReturn As Message = Nothing
         Dim loParam As New BFM00304DTO
@@ -272,10 +272,10 @@ Public Class BFM00300StreamingService
                 .CLANG_ID = CStr(R_Utility.R_GetStreamingContext("CLANG_ID"))
             End With
 
-            loResult = loPayMethod.getCmbVenueList4(loParam)
+            loResult = loCls.getCmbVenueList4(loParam)
 
             If loResult IsNot Nothing Then
-                Dim loByteResult As List(Of Byte()) = CType(R_Utility.R_GetChunkData(Of BFM00300CommonDTO)(loResult, R_BackGlobalVar.CHUNK_SIZE), List(Of Byte()))
+                Dim loByteResult As List(Of Byte()) = R_Utility.R_GetChunkData(Of BFM00300CommonDTO)(loResult, R_BackGlobalVar.CHUNK_SIZE)
 
                 loReturn = R_StreamUtility(Of Byte()).WriteToMessage(loByteResult.AsEnumerable, "getCmbVenueList4")
             End If
@@ -293,7 +293,7 @@ Public Class BFM00300StreamingService
     ''' </summary>
     Public Function getViewList4() As Message Implements IBFM00300StreamingService.getViewList4
         Dim loEx As New R_Exception()
-        Dim loPayMethod As New BFM00304CLS()
+        Dim loCls As New BFM00304CLS()
         Dim loResult As List(Of BFM00300CommonDTO)
         Dim loReturn As Message = Nothing
         Dim loParam As New BFM00304DTO
@@ -309,10 +309,10 @@ Public Class BFM00300StreamingService
                 .CMONTH = CStr(R_Utility.R_GetStreamingContext("CMONTH"))
             End With
 
-            loResult = loPayMethod.getViewList4(loParam)
+            loResult = loCls.getViewList4(loParam)
 
             If loResult IsNot Nothing Then
-                Dim loByteResult As List(Of Byte()) = CType(R_Utility.R_GetChunkData(Of BFM00300CommonDTO)(loResult, R_BackGlobalVar.CHUNK_SIZE), List(Of Byte()))
+                Dim loByteResult As List(Of Byte()) = R_Utility.R_GetChunkData(Of BFM00300CommonDTO)(loResult, R_BackGlobalVar.CHUNK_SIZE)
 
                 loReturn = R_StreamUtility(Of Byte()).WriteToMessage(loByteResult.AsEnumerable, "getViewList4")
             End If
@@ -330,7 +330,7 @@ Public Class BFM00300StreamingService
     ''' </summary>
     Public Function getDailyList4() As Message Implements IBFM00300StreamingService.getDailyList4
         Dim loEx As New R_Exception()
-        Dim loPayMethod As New BFM00304CLS()
+        Dim loCls As New BFM00304CLS()
         Dim loResult As List(Of BFM00300CommonDTO)
         Dim loReturn As Message = Nothing
         Dim loParam As New BFM00304DTO
@@ -347,10 +347,10 @@ Public Class BFM00300StreamingService
                 .CLANG_ID = CStr(R_Utility.R_GetStreamingContext("CLANG_ID"))
             End With
 
-            loResult = loPayMethod.getDailyList4(loParam)
+            loResult = loCls.getDailyList4(loParam)
 
             If loResult IsNot Nothing Then
-                Dim loByteResult As List(Of Byte()) = CType(R_Utility.R_GetChunkData(Of BFM00300CommonDTO)(loResult, R_BackGlobalVar.CHUNK_SIZE), List(Of Byte()))
+                Dim loByteResult As List(Of Byte()) = R_Utility.R_GetChunkData(Of BFM00300CommonDTO)(loResult, R_BackGlobalVar.CHUNK_SIZE)
 
                 loReturn = R_StreamUtility(Of Byte()).WriteToMessage(loByteResult.AsEnumerable, "getDailyList4")
             End If
@@ -368,17 +368,17 @@ Public Class BFM00300StreamingService
     ''' </summary>
     Public Function getIconList() As Message Implements IBFM00300StreamingService.getIconList
         Dim loEx As New R_Exception()
-        Dim loPayMethod As New BFM00300CLS()
+        Dim loCls As New BFM00300CLS()
         Dim loResult As List(Of BFM00300CommonDTO)
         Dim loReturn As Message = Nothing
         Dim lcLanguage As String = ""
 
         Try
             lcLanguage = CStr(R_Utility.R_GetStreamingContext("CLANG_ID"))
-            loResult = loPayMethod.getIconList(lcLanguage)
+            loResult = loCls.getIconList(lcLanguage)
 
             If loResult IsNot Nothing Then
-                Dim loByteResult As List(Of Byte()) = CType(R_Utility.R_GetChunkData(Of BFM00300CommonDTO)(loResult, R_BackGlobalVar.CHUNK_SIZE), List(Of Byte()))
+                Dim loByteResult As List(Of Byte()) = R_Utility.R_GetChunkData(Of BFM00300CommonDTO)(loResult, R_BackGlobalVar.CHUNK_SIZE)
 
                 loReturn = R_StreamUtility(Of Byte()).WriteToMessage(loByteResult.AsEnumerable, "getIconList")
             End If
