@@ -11,7 +11,7 @@ Public Class BCM00200StreamingService
     ''' context, not from parameters.
     ''' </summary>
     Public Function GetUnitList() As Message Implements IBCM00200StreamingService.GetUnitList
-        Dim loGetPropertyList As List(Of Byte())
+        Dim loGetUnitList As List(Of Byte())
         Dim loRtn As Message = Nothing
         Dim lcExc As New R_Exception
         Dim loCls As New BCM00200Cls()
@@ -27,8 +27,8 @@ Public Class BCM00200StreamingService
 
             ' A Nothing result returns no message, while an empty list is still streamed.
             If lcResult IsNot Nothing Then
-                loGetPropertyList = R_Utility.R_GetChunkData(lcResult, R_BackEnd.R_BackGlobalVar.CHUNK_SIZE)
-                loRtn = R_StreamUtility(Of Byte()).WriteToMessage(loGetPropertyList.AsEnumerable(), "GetUnitList")
+                loGetUnitList = R_Utility.R_GetChunkData(lcResult, R_BackEnd.R_BackGlobalVar.CHUNK_SIZE)
+                loRtn = R_StreamUtility(Of Byte()).WriteToMessage(loGetUnitList.AsEnumerable(), "GetUnitList")
             End If
 
         Catch ex As Exception
