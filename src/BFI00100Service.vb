@@ -32,8 +32,7 @@ Partial Public Class BFI00100Service
     End Function
 
     Public Function Svc_R_Save(ByVal poEntity As BFI00100Back.BFI00100DTO, ByVal poCRUDMode As R_Common.eCRUDMode) As BFI00100Back.BFI00100DTO Implements IBFI00100Service.Svc_R_Save
-        Dim loData As BFI00100Back.BFI00100DTO = Nothing
-        Return loData
+        Return Nothing
     End Function
 
     ''' <summary>
