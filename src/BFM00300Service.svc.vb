@@ -115,17 +115,15 @@ Public Class BFM00300Service
     End Sub
 
     ''' <summary>
-    ''' pcProperty is a BFM00300DTO despite its name. It reaches the back end through loParam
-    ''' with no field changed.
+    ''' pcProperty is a BFM00300DTO despite its name. It reaches the back end with no field
+    ''' changed.
     ''' </summary>
     Public Function checkRebookingFacility(pcProperty As BFM00300DTO) As Integer Implements IBFM00300Service.checkRebookingFacility
-        Dim loParam As BFM00300DTO
         Dim loException As New R_Exception
         Dim loObj As New BFM00300Back.BFM00300CLS()
         Dim llRtn As Integer
         Try
-            loParam = pcProperty
-            llRtn = loObj.checkRebookingFacility(loParam)
+            llRtn = loObj.checkRebookingFacility(pcProperty)
         Catch ex As Exception
             loException.Add(ex)
         End Try
