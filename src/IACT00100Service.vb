@@ -5,8 +5,8 @@ Imports ACT00100Back
 Imports System.ServiceModel
 
 ''' <summary>
-''' This file also declares IACT00100Service, a record contract. Its extra operation returns an
-''' ACT00100DTO for a property code string.
+''' Record contract for ACT00100. Its extra operation returns an ACT00100DTO for a property code
+''' string.
 ''' </summary>
 <ServiceContract()>
 Public Interface IACT00100Service
