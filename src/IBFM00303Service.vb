@@ -6,8 +6,7 @@ Imports System.ServiceModel
 Imports GSM02700Back
 
 ''' <summary>
-''' Record contract for BFM00303DTO. It is served by the shared BFM00300Cls back-end class, not
-''' by a class of its own.
+''' Record contract for BFM00303DTO, served by its own back-end class BFM00303CLS.
 ''' </summary>
 <ServiceContract()>
 Public Interface IBFM00303Service

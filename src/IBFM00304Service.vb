@@ -16,8 +16,8 @@ Public Interface IBFM00304Service
 End Interface
 
 ''' <summary>
-''' Also backed by BFM00300Cls. Both the record read and the hint lookup take the full
-''' BFM00304DTO as their key.
+''' The record read is served by BFM00300Cls. Both the record read and the hint lookup take the
+''' full BFM00304DTO as their key.
 ''' </summary>
 Partial Public Class BFM00304Service
     Implements IBFM00304Service

@@ -9,7 +9,7 @@ Public Interface IBFM00305Service
     Inherits R_IServicebase(Of BFM00305DTO)
 
     ''' <summary>
-    ''' Returns a plain Boolean decided by BFM00300Cls for the given record.
+    ''' Returns a plain Boolean decided by BFM00305CLS for the given record.
     ''' </summary>
     <OperationContract()>
     <FaultContract(GetType(R_ServiceExceptions))>
