@@ -100,7 +100,6 @@ Public Class PMTests
         Assert.Equal({"T1 1 0 1", "T2 1 1 0"}, loRows.Select(Function(r) $"{r.CBUILDING_ID} {r.NRECEIVED} {r.NPICKED_UP} {r.NWAITING}"))
         Assert.Equal({"T1", "T2", "T3"}, Stream(Of IPMR00100StreamingService, PMR00100Common.ComboBoxDTO)("PMR00100StreamingService", Function(c) c.GetCmbTower(),
                                                                                                           "CPROPERTY_ID", "PM6P").Select(Function(r) r.CCODE))
-        ' The company now reaches the property list (the mended slip).
         Assert.Equal({"Park"}, Stream(Of IPMR00100StreamingService, PMR00100Common.PMR00100CommonDTO)("PMR00100StreamingService", Function(c) c.GetCmbProperty(),
                                                                                         "CCOMPANY_ID", "PM6", "CUSER_LOGIN", "U1").Select(Function(r) r.CPROPERTY_NAME))
     End Sub
