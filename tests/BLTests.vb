@@ -91,7 +91,7 @@ Public Class BLTests
         Assert.Contains("ID", Codes(Function(c) c.getCmbNationality(), laFloor))
         Assert.Contains("SPO", Codes(Function(c) c.getCmbRelation(), laFloor))
         Assert.Contains("NEW", Codes(Function(c) c.getCmbTransType(), {}))
-        Assert.Equal({"10", "20", "30"}, Codes(Function(c) c.getCmbTransStatus(), {}))
+        Assert.Equal({BLT00100CLS.STATUS_OPEN, BLT00100CLS.STATUS_CONFIRMED, BLT00100CLS.STATUS_MOVED_OUT}, Codes(Function(c) c.getCmbTransStatus(), {}))
     End Sub
 
     <Fact>
