@@ -19,8 +19,8 @@ Public Class GSM01000Tests
         Sql("INSERT INTO APPROVAL_USER (CCOMPANY_ID, CDEPT_CODE, CTRANS_CODE, CUSER_ID, NSEQUENCE) VALUES " &
             "('GSM1020', 'D1', 'T1', 'U2', 1), ('GSM1020', 'D1', 'T1', 'U1', 2), ('GSM1020', 'D2', 'T1', 'U3', 1)")
         Sql("INSERT INTO APPROVAL_REPLACEMENT (CCOMPANY_ID, CDEPT_CODE, CTRANS_CODE, CUSER_ID, CREPLACEMENT_ID) VALUES ('GSM1020', 'D1', 'T1', 'U1', 'U3')")
-        Dim Names = Function(pcCall As Func(Of IGSM01020StreamingService, Channels.Message), pcContext As String())
-                        Return Stream(Of IGSM01020StreamingService, GSM01020UserDTO)("GSM01020StreamingService", pcCall, pcContext).Select(Function(r) r.CUSER_NAME)
+        Dim Names = Function(poCall As Func(Of IGSM01020StreamingService, Channels.Message), paContext As String())
+                        Return Stream(Of IGSM01020StreamingService, GSM01020UserDTO)("GSM01020StreamingService", poCall, paContext).Select(Function(r) r.CUSER_NAME)
                     End Function
 
         Assert.Equal({"Bob", "Ann"}, Names(Function(c) c.getListAppUser(), {"CCOMPANY_ID", "GSM1020", "CDEPT_CODE", "D1", "CTRANS_CODE", "T1"}))
@@ -53,8 +53,8 @@ Public Class GSM01000Tests
         Sql("INSERT INTO PROPERTY (CCOMPANY_ID, CPROPERTY_ID, CPROPERTY_NAME) VALUES ('GSM1100', 'GSM01100P1', 'Tower'), ('GSM1100', 'GSM01100P2', 'Mall')")
         Sql("INSERT INTO PROPERTY_TRANS (CCOMPANY_ID, CPROPERTY_ID, CTRANS_CODE) VALUES ('GSM1100', 'GSM01100P1', 'T2')")
         Sql("INSERT INTO USER_PROPERTY (CCOMPANY_ID, CUSER_ID, CPROPERTY_ID) VALUES ('GSM1100', 'U1', 'GSM01100P2')")
-        Dim Names = Function(pcCall As Func(Of IGSM01100StreamingService, Channels.Message), pcContext As String())
-                        Return Stream(Of IGSM01100StreamingService, GSM01100StreamDTO)("GSM01100StreamingService", pcCall, pcContext).Select(Function(r) r.CNAME)
+        Dim Names = Function(poCall As Func(Of IGSM01100StreamingService, Channels.Message), paContext As String())
+                        Return Stream(Of IGSM01100StreamingService, GSM01100StreamDTO)("GSM01100StreamingService", poCall, paContext).Select(Function(r) r.CNAME)
                     End Function
 
         Assert.Equal({"General ledger"}, Names(Function(c) c.GetCmbModule(), {"CLANG_ID", "GSM1100L"}))
