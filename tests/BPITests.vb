@@ -7,12 +7,6 @@ Imports BPR00100Common
 ''' <summary>The BPF00900 checks, the e-form inquiries BPI00100 and BPI00200 and the e-form report BPR00100.</summary>
 Public Class BPITests
 
-    ''' <summary>The rows of the streaming operation pcCall of the contract TContract (served by its class of the same name less the I).</summary>
-    Private Shared Function Rows(Of TContract, TRow)(pcCall As String, ParamArray paContext() As String) As List(Of TRow)
-        Return Stream(Of TContract, TRow)(GetType(TContract).Name.Substring(1),
-                                          Function(c) CType(GetType(TContract).GetMethod(pcCall).Invoke(c, Nothing), Channels.Message), paContext)
-    End Function
-
     ''' <summary>
     ''' Property pcId & "P" of company pcId, seen by user pcId & "U", with e-form types T1, T2, tenants TA, TB, units U1, U2 and
     ''' four e-forms (type, month, tenant, unit, status, work status): R1 T1 01 TA U2 DRAFT OPEN, R2 T2 02 TA U1 APPROVED
@@ -56,7 +50,7 @@ Public Class BPITests
     <Fact>
     Public Sub EFormInquiryFiltersTypePeriodAndStatusesAndNamesThemWithItsPickLists()
         EForms("BPI1")
-        Dim Inquiry = Function(paContext As String()) Rows(Of IBPI00100StreamingService, BPI00100StreamDTO)("GenerateInquiry",
+        Dim Inquiry = Function(paContext As String()) BPMTests.Rows(Of IBPI00100StreamingService, BPI00100StreamDTO)("GenerateInquiry",
             {"CPROPERTY_ID", "BPI1P", "CLANGUAGE_ID", "BPI1L"}.Concat(paContext).ToArray())
         Dim laAll = maAllStatuses.Concat({"LALL_EFORM", "true", "LWORK_OPEN", "true", "LWORK_INPROGRESS", "true", "LWORK_CLOSED", "true"}).ToArray()
 
@@ -67,29 +61,29 @@ Public Class BPITests
         Assert.Equal({"R1"}, Inquiry({"CTRANSACTION_CODE", "T1", "LDRAFT", "true", "LCLOSED", "true", "LWORK_OPEN", "true"}).Select(Function(r) r.CREFERENCE_NO))
         Assert.Equal({"R2"}, Inquiry({"CTRANSACTION_CODE", "T2", "LAPPROVED", "true", "LWORK_OPEN", "true", "LWORK_INPROGRESS", "true"}).Select(Function(r) r.CREFERENCE_NO))
 
-        Assert.Equal({"BPI1P"}, Rows(Of IBPI00100StreamingService, BPI00100StreamDTO)("GetCmbProperty", "CCOMPANY_ID", "BPI1", "CUSER_ID", "BPI1U").Select(Function(r) r.CCODE))
-        Assert.Equal({"T1 Move in", "T2 Renovation"}, Rows(Of IBPI00100StreamingService, BPI00100StreamDTO)("GetCmbEFormType", "CPROPERTY_ID", "BPI1P").Select(Function(r) r.CCODE & " " & r.CNAME))
+        Assert.Equal({"BPI1P"}, BPMTests.Rows(Of IBPI00100StreamingService, BPI00100StreamDTO)("GetCmbProperty", "CCOMPANY_ID", "BPI1", "CUSER_ID", "BPI1U").Select(Function(r) r.CCODE))
+        Assert.Equal({"T1 Move in", "T2 Renovation"}, BPMTests.Rows(Of IBPI00100StreamingService, BPI00100StreamDTO)("GetCmbEFormType", "CPROPERTY_ID", "BPI1P").Select(Function(r) r.CCODE & " " & r.CNAME))
     End Sub
 
     <Fact>
     Public Sub TenantInquiryFiltersByTenantOrTypeOnlyWithItsLists()
         EForms("BPI2")
-        Dim Inquiry = Function(pcBy As String, pcValue As String) Rows(Of IBPI00200StreamingService, BPI00200StreamDTO)("GenerateInquiry",
+        Dim Inquiry = Function(pcBy As String, pcValue As String) BPMTests.Rows(Of IBPI00200StreamingService, BPI00200StreamDTO)("GenerateInquiry",
             "CPROPERTY_ID", "BPI2P", "CLANG_ID", "BPI2L", "CFILTER_BY", pcBy, "CFILTER_VALUE", pcValue)
 
         Assert.Equal({"R1 Draft", "R2 Approved"}, Inquiry("TENANT", "TA").Select(Function(r) r.CREFERENCE_NO & " " & r.CTRANS_STATUS_NAME))
         Assert.Equal({"R2", "R4"}, Inquiry("TRANSACTION_TYPE", "T2").Select(Function(r) r.CREFERENCE_NO))
         Assert.Empty(Inquiry("UNIT", "U1"))
 
-        Assert.Equal({"BPI2P"}, Rows(Of IBPI00200StreamingService, BPI00200StreamDTO)("GetCmbProperty", "CCOMPANY_ID", "BPI2", "CUSER_ID", "BPI2U").Select(Function(r) r.CCODE))
-        Assert.Equal({"T1", "T2"}, Rows(Of IBPI00200StreamingService, BPI00200StreamDTO)("GetCmbTransactionType", "CPROPERTY_ID", "BPI2P").Select(Function(r) r.CCODE))
-        Assert.Equal({"TA Ann", "TB Bob"}, Rows(Of IBPI00200StreamingService, BPI00200StreamDTO)("getTenantList", "CPROPERTY_ID", "BPI2P").Select(Function(r) r.CTENANT_ID & " " & r.CTENANT_NAME))
+        Assert.Equal({"BPI2P"}, BPMTests.Rows(Of IBPI00200StreamingService, BPI00200StreamDTO)("GetCmbProperty", "CCOMPANY_ID", "BPI2", "CUSER_ID", "BPI2U").Select(Function(r) r.CCODE))
+        Assert.Equal({"T1", "T2"}, BPMTests.Rows(Of IBPI00200StreamingService, BPI00200StreamDTO)("GetCmbTransactionType", "CPROPERTY_ID", "BPI2P").Select(Function(r) r.CCODE))
+        Assert.Equal({"TA Ann", "TB Bob"}, BPMTests.Rows(Of IBPI00200StreamingService, BPI00200StreamDTO)("getTenantList", "CPROPERTY_ID", "BPI2P").Select(Function(r) r.CTENANT_ID & " " & r.CTENANT_NAME))
     End Sub
 
     <Fact>
     Public Sub EFormReportFiltersAndGroupsItsEForms()
         EForms("BPR1")
-        Dim Report = Function(paContext As String()) Rows(Of IBPR00100StreamingService, BPR00100CommonDTO)("getReport",
+        Dim Report = Function(paContext As String()) BPMTests.Rows(Of IBPR00100StreamingService, BPR00100CommonDTO)("getReport",
             {"CPROPERTY_ID", "BPR1P", "CLANG_ID", "BPR1L", "CPERIOD_FROM", "202501", "CPERIOD_TO", "202512"}.Concat(paContext).ToArray()).Select(Function(r) r.CREFERENCE_NO)
         Dim laAll = maAllStatuses.Concat({"LALL_EFORM", "true", "LALL_UNIT", "true"}).ToArray()
 
@@ -114,9 +108,9 @@ Public Class BPITests
             "('BPR2', 'BPR2P', 'BPR2U', 'SUBMIT', 'T1', 'R3', '2025-01-08 08:00:00')")
         Dim laR1 = {"CPROPERTY_ID", "BPR2P", "CTRANSACTION_CODE", "T1", "CREFERENCE_NO", "R1", "CLANG_ID", "BPR2L"}
 
-        Dim loWork = Rows(Of IBPR00100StreamingService, BPR00100CommonDTO)("getSubReport", laR1)
+        Dim loWork = BPMTests.Rows(Of IBPR00100StreamingService, BPR00100CommonDTO)("getSubReport", laR1)
         Assert.Equal({"1 Clean Open ", "2 Paint  Una"}, loWork.Select(Function(r) $"{r.NSEQUENCE} {r.CWORK_DESCRIPTION} {r.CWORK_STATUS_NAME} {r.CUSER_NAME}"))
-        Dim History = Function(pcOnly As String) Rows(Of IBPR00100StreamingService, BPR00100CommonDTO)("getSubReport2", laR1.Concat({"LAPPROVAL_ONLY", pcOnly}).ToArray())
+        Dim History = Function(pcOnly As String) BPMTests.Rows(Of IBPR00100StreamingService, BPR00100CommonDTO)("getSubReport2", laR1.Concat({"LAPPROVAL_ONLY", pcOnly}).ToArray())
         Assert.Equal({"SUBMIT", "REJECT", "REDRAFT", "APPROVE"}, History("false").Select(Function(r) r.CACTION))
         Assert.Equal({"REJECT Una", "APPROVE Una"}, History("true").Select(Function(r) r.CACTION & " " & r.CUSER_NAME))
     End Sub
@@ -124,8 +118,8 @@ Public Class BPITests
     <Fact>
     Public Sub EFormReportPickListsLookupsAndEmailFormat()
         EForms("BPR3")
-        Dim List = Function(pcCall As String, paContext As String()) Rows(Of IBPR00100StreamingService, BPR00100CommonDTO)(pcCall, paContext)
-        Dim Combo = Function(pcCall As String, paContext As String()) Rows(Of IBPR00100StreamingService, ComboBoxDTO)(pcCall, paContext).Select(Function(r) r.CCODE)
+        Dim List = Function(pcCall As String, paContext As String()) BPMTests.Rows(Of IBPR00100StreamingService, BPR00100CommonDTO)(pcCall, paContext)
+        Dim Combo = Function(pcCall As String, paContext As String()) BPMTests.Rows(Of IBPR00100StreamingService, ComboBoxDTO)(pcCall, paContext).Select(Function(r) r.CCODE)
 
         Assert.Equal({"BPR3P"}, Combo("GetCmbProperty", {"CCOMPANY_ID", "BPR3", "CUSER_ID", "BPR3U"}))
         Assert.Equal({"T1", "T2"}, Combo("GetCmbEFormType", {"CPROPERTY_ID", "BPR3P"}))

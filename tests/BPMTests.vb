@@ -20,7 +20,7 @@ Public Class BPMTests
     End Function
 
     ''' <summary>The rows of the streaming operation pcCall of the contract TContract (served by its class of the same name less the I).</summary>
-    Private Shared Function Rows(Of TContract, TRow)(pcCall As String, ParamArray paContext() As String) As List(Of TRow)
+    Friend Shared Function Rows(Of TContract, TRow)(pcCall As String, ParamArray paContext() As String) As List(Of TRow)
         Return Stream(Of TContract, TRow)(GetType(TContract).Name.Substring(1),
                                           Function(c) CType(GetType(TContract).GetMethod(pcCall).Invoke(c, Nothing), Channels.Message), paContext)
     End Function
