@@ -54,7 +54,7 @@ Public Class BPTTests
         Dim lcCompany = pcProgram, lcProperty = pcProgram & "P"
         Setup(lcCompany, pcProgram)
         Dim loClient = Client(Of TContract)(pcProgram & "Service")
-        Dim loRecord = DirectCast(CObj(loClient), R_BackEnd.R_IServicebase(Of TDTO))
+        Dim loRecord = DirectCast(loClient, R_BackEnd.R_IServicebase(Of TDTO))
         Dim FormKey = Function() New TDTO With {.CCOMPANY_ID = lcCompany, .CPROPERTY_ID = lcProperty, .CREFERENCE_NO = "EF0008", .CUSER_ID = "U1"}
 
         ' Defaults: the next number of the program's numbering, the terms of its e-form type.
