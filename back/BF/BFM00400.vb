@@ -34,18 +34,18 @@ Namespace BFM00400Back
     Public Class BFM00400CLS
 
         Private Const BY_KEY As String = "WHERE CPROPERTY_ID = @CPROPERTY_ID AND CPAYMENT_GATEWAY = @CPAYMENT_GATEWAY"
-        Private Const COLUMNS As String = "SELECT CPROPERTY_ID, CPAYMENT_GATEWAY, CMERCHANT_ID, NVA_EXPIRED_TIME, LACTIVE FROM BF_PAYMENT_GATEWAY_CONFIG "
+        Private Const SELECT_CONFIG As String = "SELECT CPROPERTY_ID, CPAYMENT_GATEWAY, CMERCHANT_ID, NVA_EXPIRED_TIME, LACTIVE FROM BF_PAYMENT_GATEWAY_CONFIG "
 
         Public Sub R_Delete(poEntity As BFM00400DTO)
             DbHelper.Execute("DELETE FROM BF_PAYMENT_GATEWAY_CONFIG " & BY_KEY, poEntity)
         End Sub
 
         Public Function R_GetRecord(poEntity As BFM00400DTO) As BFM00400DTO
-            Return DbHelper.GetRecord(Of BFM00400DTO)(COLUMNS & BY_KEY, poEntity)
+            Return DbHelper.GetRecord(Of BFM00400DTO)(SELECT_CONFIG & BY_KEY, poEntity)
         End Function
 
         Public Function R_Save(poEntity As BFM00400DTO, poCRUDMode As eCRUDMode) As BFM00400DTO
-            Return DbHelper.SaveRecord(poEntity, poCRUDMode, COLUMNS & BY_KEY,
+            Return DbHelper.SaveRecord(poEntity, poCRUDMode, SELECT_CONFIG & BY_KEY,
                 "INSERT INTO BF_PAYMENT_GATEWAY_CONFIG (CPROPERTY_ID, CPAYMENT_GATEWAY, CMERCHANT_ID, NVA_EXPIRED_TIME, LACTIVE) " &
                 "VALUES (@CPROPERTY_ID, @CPAYMENT_GATEWAY, @CMERCHANT_ID, @NVA_EXPIRED_TIME, @LACTIVE)",
                 "UPDATE BF_PAYMENT_GATEWAY_CONFIG SET CMERCHANT_ID = @CMERCHANT_ID, NVA_EXPIRED_TIME = @NVA_EXPIRED_TIME, LACTIVE = @LACTIVE " & BY_KEY)
@@ -66,7 +66,7 @@ Namespace BFM00400Back
         End Function
 
         Public Function getConfigList(poEntity As BFM00400DTO) As List(Of BFM00400Common.BFM00400CommonDTO)
-            Return DbHelper.Query(Of BFM00400Common.BFM00400CommonDTO)(COLUMNS & "WHERE CPROPERTY_ID = @CPROPERTY_ID ORDER BY CPAYMENT_GATEWAY", poEntity)
+            Return DbHelper.Query(Of BFM00400Common.BFM00400CommonDTO)(SELECT_CONFIG & "WHERE CPROPERTY_ID = @CPROPERTY_ID ORDER BY CPAYMENT_GATEWAY", poEntity)
         End Function
 
     End Class
