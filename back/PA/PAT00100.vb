@@ -105,10 +105,10 @@ Namespace PAT00100Back
             SetUnique(poParam, "CPOLICE_NO", "The police number is registered for another vehicle.")
         End Sub
 
-        ''' <summary>The parking terms of the property poParam.</summary>
-        Public Function getTermConditionParking(poParam As String) As String
+        ''' <summary>The parking terms of the property pcPropertyId.</summary>
+        Public Function getTermConditionParking(pcPropertyId As String) As String
             Return DbHelper.GetRecord(Of PAM00100DTO)("SELECT CTERM_CONDITION FROM PA_SETUP WHERE CPROPERTY_ID = @CPROPERTY_ID",
-                                                      New With {.CPROPERTY_ID = poParam}).CTERM_CONDITION
+                                                      New With {.CPROPERTY_ID = pcPropertyId}).CTERM_CONDITION
         End Function
 
         ''' <summary>The fees of the tenant's vehicles in the period, in NTOTAL_PARKING_FEE.</summary>
