@@ -299,7 +299,6 @@ Public Class BLT00100StreamingService
         Dim loResult As List(Of BLT00100Common.ComboboxDTO)
         Dim loReturn As System.ServiceModel.Channels.Message = Nothing
 
-        Dim loData As BLT00100Back.BLT00100DTO = New BLT00100Back.BLT00100DTO
         Dim loRtn As List(Of Byte())
 
         Try
@@ -329,7 +328,6 @@ Public Class BLT00100StreamingService
         Dim loResult As List(Of BLT00100Common.ComboboxDTO)
         Dim loReturn As System.ServiceModel.Channels.Message = Nothing
 
-        Dim loData As BLT00100Back.BLT00100DTO = New BLT00100Back.BLT00100DTO
         Dim loRtn As List(Of Byte())
 
         Try
