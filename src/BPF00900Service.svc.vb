@@ -49,7 +49,6 @@ Public Class BPF00900Service
     Sub userValidate(poParam As BPF00900Back.BPF00900DTO) Implements IBPF00900Service.userValidate
         Dim loEx As New R_Exception
         Dim loCls As New BPF00900Back.BPF00900CLS
-        Dim liResult As Integer
 
         Try
             loCls.userValidate(poParam)
