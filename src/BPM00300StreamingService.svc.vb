@@ -16,8 +16,7 @@ Public Class BPM00300StreamingService
 			Dim loData As List(Of BPM00300Common.BPM00300StreamDTO)
 			' The company id is read from key "CCOMPANY_ID" and passed to the class as a
 			' string.
-			Dim loCompanyIdContext As Object = R_Utility.R_GetStreamingContext("CCOMPANY_ID")
-			loData = loCls.GetTransactionList(CStr(loCompanyIdContext))
+			loData = loCls.GetTransactionList(CStr(R_Utility.R_GetStreamingContext("CCOMPANY_ID")))
 
 			' When the class returns Nothing, no message is built and Nothing is returned. An
 			' empty list is still chunked and written.
