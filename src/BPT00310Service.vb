@@ -14,12 +14,12 @@ Public Class BPT00310Service
 
     Public Sub Svc_R_Delete(ByVal poEntity As BPT00310DTO) Implements IBPT00310Service.Svc_R_Delete
         Dim loEx As New R_Exception
-        Dim loResult As BPT00310CLS
+        Dim loCls As BPT00310CLS
 
-        loResult = New BPT00310CLS()
+        loCls = New BPT00310CLS()
 
         Try
-            loResult.R_Delete(poEntity)
+            loCls.R_Delete(poEntity)
         Catch ex As Exception
             loEx.Add(ex)
         End Try
@@ -32,13 +32,13 @@ Public Class BPT00310Service
 
     Public Function Svc_R_GetRecord(ByVal poEntity As BPT00310DTO) As BPT00310DTO Implements IBPT00310Service.Svc_R_GetRecord
         Dim loEx As New R_Exception
-        Dim loResult As BPT00310CLS
+        Dim loCls As BPT00310CLS
 
-        loResult = New BPT00310CLS()
+        loCls = New BPT00310CLS()
         Dim loReturn As BPT00310DTO = Nothing
 
         Try
-            loReturn = loResult.R_GetRecord(poEntity)
+            loReturn = loCls.R_GetRecord(poEntity)
         Catch ex As Exception
             loEx.Add(ex)
         End Try
@@ -53,13 +53,13 @@ Public Class BPT00310Service
     ''' </summary>
     Public Function Svc_R_Save(ByVal poEntity As BPT00310DTO, ByVal poCRUDMode As eCRUDMode) As BPT00310DTO Implements IBPT00310Service.Svc_R_Save
         Dim loEx As New R_Exception
-        Dim loResult As BPT00310CLS
+        Dim loCls As BPT00310CLS
 
-        loResult = New BPT00310CLS()
+        loCls = New BPT00310CLS()
         Dim loReturn As BPT00310DTO = Nothing
 
         Try
-            loReturn = loResult.R_Save(poEntity, poCRUDMode)
+            loReturn = loCls.R_Save(poEntity, poCRUDMode)
         Catch ex As Exception
             loEx.Add(ex)
         End Try
@@ -71,12 +71,12 @@ Public Class BPT00310Service
 
     Public Sub doApproveProcess(ByVal poParam As BPT00310DTO) Implements IBPT00310Service.doApproveProcess
         Dim loEx As New R_Exception
-        Dim loResult As BPT00310CLS
+        Dim loCls As BPT00310CLS
 
-        loResult = New BPT00310CLS()
+        loCls = New BPT00310CLS()
 
         Try
-            loResult.doApproveProcess(poParam)
+            loCls.doApproveProcess(poParam)
         Catch ex As Exception
             loEx.Add(ex)
         End Try
@@ -86,12 +86,12 @@ Public Class BPT00310Service
 
     Public Sub doRejectProcess(ByVal poParam As BPT00310DTO) Implements IBPT00310Service.doRejectProcess
         Dim loEx As New R_Exception
-        Dim loResult As BPT00310CLS
+        Dim loCls As BPT00310CLS
 
-        loResult = New BPT00310CLS()
+        loCls = New BPT00310CLS()
 
         Try
-            loResult.doRejectProcess(poParam)
+            loCls.doRejectProcess(poParam)
         Catch ex As Exception
             loEx.Add(ex)
         End Try
@@ -104,12 +104,12 @@ Public Class BPT00310Service
     ''' </summary>
     Public Function getDefaultTermCondition(ByVal poParam As String) As BPT00310DTO Implements IBPT00310Service.getDefaultTermCondition
         Dim loEx As New R_Exception
-        Dim loRtn As BPT00310CLS
+        Dim loCls As BPT00310CLS
         Dim loReturn As BPT00310DTO = Nothing
 
-        loRtn = New BPT00310CLS()
+        loCls = New BPT00310CLS()
         Try
-            loReturn = loRtn.getDefaultTermCondition(poParam)
+            loReturn = loCls.getDefaultTermCondition(poParam)
         Catch ex As Exception
             loEx.Add(ex)
         End Try
@@ -121,12 +121,12 @@ Public Class BPT00310Service
 
     Public Function getReferenceNo(ByVal poParam As BPT00310DTO) As BPT00310DTO Implements IBPT00310Service.getReferenceNo
         Dim loEx As New R_Exception
-        Dim loRtn As BPT00310CLS
+        Dim loCls As BPT00310CLS
         Dim loReturn As BPT00310DTO = Nothing
 
-        loRtn = New BPT00310CLS()
+        loCls = New BPT00310CLS()
         Try
-            loReturn = loRtn.getReferenceNo(poParam)
+            loReturn = loCls.getReferenceNo(poParam)
         Catch ex As Exception
             loEx.Add(ex)
         End Try
@@ -142,12 +142,12 @@ Public Class BPT00310Service
     ''' </summary>
     Public Function getEnableApproveReject(ByVal poParam As String) As Boolean Implements IBPT00310Service.getEnableApproveReject
         Dim loEx As New R_Exception
-        Dim loRtn As BPT00310CLS
+        Dim loCls As BPT00310CLS
         Dim lbResult As Boolean
 
-        loRtn = New BPT00310CLS()
+        loCls = New BPT00310CLS()
         Try
-            lbResult = loRtn.getEnableApproveReject(poParam)
+            lbResult = loCls.getEnableApproveReject(poParam)
         Catch ex As Exception
             loEx.Add(ex)
         End Try
@@ -163,11 +163,11 @@ Public Class BPT00310Service
     ''' </summary>
     Public Sub doRedraftProcess(ByVal poParam As BPT00310DTO) Implements IBPT00310Service.doRedraftProcess
         Dim loEx As New R_Exception
-        Dim loRtn As BPT00310CLS
+        Dim loCls As BPT00310CLS
 
-        loRtn = New BPT00310CLS()
+        loCls = New BPT00310CLS()
         Try
-            loRtn.doRedraftProcess(poParam)
+            loCls.doRedraftProcess(poParam)
         Catch ex As Exception
             loEx.Add(ex)
         End Try
@@ -177,11 +177,11 @@ Public Class BPT00310Service
 
     Public Sub doSubmitProcess(ByVal poParam As BPT00310DTO) Implements IBPT00310Service.doSubmitProcess
         Dim loEx As New R_Exception
-        Dim loRtn As BPT00310CLS
+        Dim loCls As BPT00310CLS
 
-        loRtn = New BPT00310CLS()
+        loCls = New BPT00310CLS()
         Try
-            loRtn.doSubmitProcess(poParam)
+            loCls.doSubmitProcess(poParam)
         Catch ex As Exception
             loEx.Add(ex)
         End Try
@@ -194,12 +194,12 @@ Public Class BPT00310Service
     ''' </summary>
     Public Function checkEditFromTenantApps(ByVal poParam As BPT00310DTO) As Boolean Implements IBPT00310Service.checkEditFromTenantApps
         Dim loEx As New R_Exception
-        Dim loRtn As BPT00310CLS
+        Dim loCls As BPT00310CLS
         Dim llRtn As Boolean
 
-        loRtn = New BPT00310CLS()
+        loCls = New BPT00310CLS()
         Try
-            llRtn = loRtn.checkEditFromTenantApps(poParam)
+            llRtn = loCls.checkEditFromTenantApps(poParam)
         Catch ex As Exception
             loEx.Add(ex)
         End Try
