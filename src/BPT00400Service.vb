@@ -102,11 +102,11 @@ Public Class BPT00400Service
     Public Function getDefaultTermCondition(poParam As String) As BPT00400DTO Implements IBPT00400Service.getDefaultTermCondition
         Dim lcerr As New R_Exception
         Dim loObj As New BPT00400CLS
-        Dim lompResult As BPT00400DTO = Nothing
+        Dim loResult As BPT00400DTO = Nothing
         Dim loEx As Exception
 
         Try
-            lompResult = loObj.getDefaultTermCondition(poParam)
+            loResult = loObj.getDefaultTermCondition(poParam)
 
         Catch loEx
             lcerr.Add(loEx)
@@ -114,7 +114,7 @@ Public Class BPT00400Service
 
         lcerr.ConvertAndThrowToServiceExceptionIfErrors()
 
-        Return lompResult
+        Return loResult
     End Function
 
     Public Function getReferenceNo(poParam As BPT00400DTO) As BPT00400DTO Implements IBPT00400Service.getReferenceNo
