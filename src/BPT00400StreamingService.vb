@@ -19,7 +19,7 @@ Public Class BPT00400StreamingService
     Public Function getComboOvertimeList() As Message Implements IBPT00400StreamingService.getComboOvertimeList
         Dim loEx As New R_Exception
         Dim loProcess As New BPT00400CLS
-        Dim lcCHUNCKDatas As List(Of Byte())
+        Dim lcCHUNKDatas As List(Of Byte())
         Dim loResult As Message = Nothing
         Dim loResultData As List(Of ComboBoxDTO)
         Dim loParam As BPT00400DTO
@@ -36,10 +36,10 @@ Public Class BPT00400StreamingService
             ' When the process returns Nothing, loResult stays Nothing and the caller gets no
             ' message rather than an empty stream.
             If loResultData IsNot Nothing Then
-                lcCHUNCKDatas = R_Utility.R_GetChunkData(Of ComboBoxDTO)(loResultData, R_BackGlobalVar.CHUNK_SIZE)
+                lcCHUNKDatas = R_Utility.R_GetChunkData(Of ComboBoxDTO)(loResultData, R_BackGlobalVar.CHUNK_SIZE)
                 ' The action name repeats the method name. A copy of this block for another
                 ' operation must change this string as well.
-                loResult = R_StreamUtility(Of Byte()).WriteToMessage(lcCHUNCKDatas.AsEnumerable, "getComboOvertimeList")
+                loResult = R_StreamUtility(Of Byte()).WriteToMessage(lcCHUNKDatas.AsEnumerable, "getComboOvertimeList")
             End If
 
         Catch ex As Exception
@@ -58,7 +58,7 @@ Public Class BPT00400StreamingService
     Public Function getComboPropertyList() As Message Implements IBPT00400StreamingService.getComboPropertyList
         Dim loEx As New R_Exception
         Dim loProcess As New BPT00400CLS
-        Dim lcCHUNCKDatas As List(Of Byte())
+        Dim lcCHUNKDatas As List(Of Byte())
         Dim loResult As Message = Nothing
         Dim loResultData As List(Of ComboBoxDTO)
         Dim loParam As BPT00400DTO
@@ -73,8 +73,8 @@ Public Class BPT00400StreamingService
             loResultData = loProcess.getComboPropertyList(loParam)
 
             If loResultData IsNot Nothing Then
-                lcCHUNCKDatas = R_Utility.R_GetChunkData(Of ComboBoxDTO)(loResultData, R_BackGlobalVar.CHUNK_SIZE)
-                loResult = R_StreamUtility(Of Byte()).WriteToMessage(lcCHUNCKDatas.AsEnumerable, "getComboPropertyList")
+                lcCHUNKDatas = R_Utility.R_GetChunkData(Of ComboBoxDTO)(loResultData, R_BackGlobalVar.CHUNK_SIZE)
+                loResult = R_StreamUtility(Of Byte()).WriteToMessage(lcCHUNKDatas.AsEnumerable, "getComboPropertyList")
             End If
 
         Catch ex As Exception
@@ -91,7 +91,7 @@ Public Class BPT00400StreamingService
     Public Function getComboUnitList() As Message Implements IBPT00400StreamingService.getComboUnitList
         Dim loEx As New R_Exception
         Dim loProcess As New BPT00400CLS
-        Dim lcCHUNCKDatas As List(Of Byte())
+        Dim lcCHUNKDatas As List(Of Byte())
         Dim loResult As Message = Nothing
         Dim loResultData As List(Of ComboBoxDTO)
         Dim loParam As BPT00400DTO
@@ -108,8 +108,8 @@ Public Class BPT00400StreamingService
             loResultData = loProcess.getComboUnitList(loParam)
 
             If loResultData IsNot Nothing Then
-                lcCHUNCKDatas = R_Utility.R_GetChunkData(Of ComboBoxDTO)(loResultData, R_BackGlobalVar.CHUNK_SIZE)
-                loResult = R_StreamUtility(Of Byte()).WriteToMessage(lcCHUNCKDatas.AsEnumerable, "getComboUnitList")
+                lcCHUNKDatas = R_Utility.R_GetChunkData(Of ComboBoxDTO)(loResultData, R_BackGlobalVar.CHUNK_SIZE)
+                loResult = R_StreamUtility(Of Byte()).WriteToMessage(lcCHUNKDatas.AsEnumerable, "getComboUnitList")
             End If
 
         Catch ex As Exception
@@ -126,7 +126,7 @@ Public Class BPT00400StreamingService
     Public Function getTransactionList() As Message Implements IBPT00400StreamingService.getTransactionList
         Dim loEx As New R_Exception
         Dim loProcess As New BPT00400CLS
-        Dim lcCHUNCKDatas As List(Of Byte())
+        Dim lcCHUNKDatas As List(Of Byte())
         Dim loResult As Message = Nothing
         Dim loResultData As List(Of BPT00400StreamDTO)
         Dim loParam As BPT00400DTO
@@ -143,8 +143,8 @@ Public Class BPT00400StreamingService
             loResultData = loProcess.getTransactionList(loParam)
 
             If loResultData IsNot Nothing Then
-                lcCHUNCKDatas = R_Utility.R_GetChunkData(Of BPT00400StreamDTO)(loResultData, R_BackGlobalVar.CHUNK_SIZE)
-                loResult = R_StreamUtility(Of Byte()).WriteToMessage(lcCHUNCKDatas.AsEnumerable, "getTransactionList")
+                lcCHUNKDatas = R_Utility.R_GetChunkData(Of BPT00400StreamDTO)(loResultData, R_BackGlobalVar.CHUNK_SIZE)
+                loResult = R_StreamUtility(Of Byte()).WriteToMessage(lcCHUNKDatas.AsEnumerable, "getTransactionList")
             End If
 
         Catch ex As Exception
@@ -161,7 +161,7 @@ Public Class BPT00400StreamingService
     Public Function getTenantList() As Message Implements IBPT00400StreamingService.getTenantList
         Dim loEx As New R_Exception
         Dim loProcess As New BPT00400CLS
-        Dim lcCHUNCKDatas As List(Of Byte())
+        Dim lcCHUNKDatas As List(Of Byte())
         Dim loResult As Message = Nothing
         Dim loResultData As List(Of BPT00400StreamDTO)
         Dim loParam As BPT00400DTO
@@ -175,8 +175,8 @@ Public Class BPT00400StreamingService
             loResultData = loProcess.getTenantList(loParam)
 
             If loResultData IsNot Nothing Then
-                lcCHUNCKDatas = R_Utility.R_GetChunkData(Of BPT00400StreamDTO)(loResultData, R_BackGlobalVar.CHUNK_SIZE)
-                loResult = R_StreamUtility(Of Byte()).WriteToMessage(lcCHUNCKDatas.AsEnumerable, "getTenantList")
+                lcCHUNKDatas = R_Utility.R_GetChunkData(Of BPT00400StreamDTO)(loResultData, R_BackGlobalVar.CHUNK_SIZE)
+                loResult = R_StreamUtility(Of Byte()).WriteToMessage(lcCHUNKDatas.AsEnumerable, "getTenantList")
             End If
 
         Catch ex As Exception
