@@ -23,8 +23,8 @@ Public Class PAM00100StreamingService
 
         Try
             ' The property list is scoped by company and user. No property key is read here.
-            lcCCOMPANY_ID = CStr(R_Utility.R_GetStreamingContext(Of String)("CCOMPANY_ID"))
-            lcCUSER_ID = CStr(R_Utility.R_GetStreamingContext(Of String)("CUSER_ID"))
+            lcCCOMPANY_ID = R_Utility.R_GetStreamingContext(Of String)("CCOMPANY_ID")
+            lcCUSER_ID = R_Utility.R_GetStreamingContext(Of String)("CUSER_ID")
 
             loParam.CCOMPANY_ID = lcCCOMPANY_ID
             loParam.CUSER_ID = lcCUSER_ID
@@ -58,17 +58,17 @@ Public Class PAM00100StreamingService
         Dim llBackEndClass As New PAM00100Back.PAM00101CLS
         Dim loResult As System.ServiceModel.Channels.Message = Nothing
         Dim loParameter As New PAM00100Back.PAM00101DTO
-        Dim loRtnTest As List(Of PAM00100Common.PAM00100CommonDTO)
+        Dim loRtn As List(Of PAM00100Common.PAM00100CommonDTO)
         Dim loResultChunk As List(Of Byte())
 
         Try
             ' Needs CPROPERTY_ID in the context. Values are passed on as read, with no default.
-            loParameter.CPROPERTY_ID = CStr(R_Utility.R_GetStreamingContext(Of String)("CPROPERTY_ID"))
-            loParameter.CUSER_ID = CStr(R_Utility.R_GetStreamingContext(Of String)("CUSER_ID"))
+            loParameter.CPROPERTY_ID = R_Utility.R_GetStreamingContext(Of String)("CPROPERTY_ID")
+            loParameter.CUSER_ID = R_Utility.R_GetStreamingContext(Of String)("CUSER_ID")
 
-            loRtnTest = llBackEndClass.getParkingPriceList(loParameter)
-            If loRtnTest IsNot Nothing Then
-                loResultChunk = R_Utility.R_GetChunkData(Of PAM00100Common.PAM00100CommonDTO)(loRtnTest, R_BackEnd.R_BackGlobalVar.CHUNK_SIZE)
+            loRtn = llBackEndClass.getParkingPriceList(loParameter)
+            If loRtn IsNot Nothing Then
+                loResultChunk = R_Utility.R_GetChunkData(Of PAM00100Common.PAM00100CommonDTO)(loRtn, R_BackEnd.R_BackGlobalVar.CHUNK_SIZE)
 
                 loResult = R_StreamUtility(Of Byte()).WriteToMessage(loResultChunk.AsEnumerable, "getParkingPriceList")
             End If
@@ -86,15 +86,15 @@ Public Class PAM00100StreamingService
         Dim llBackEndClass As New PAM00100Back.PAM00101CLS
         Dim loResult As System.ServiceModel.Channels.Message = Nothing
         Dim loParameter As New PAM00100Back.PAM00100DTO
-        Dim loRtnTest As List(Of PAM00100Common.ComboboxDTO)
+        Dim loRtn As List(Of PAM00100Common.ComboboxDTO)
         Dim loResultChunk As List(Of Byte())
 
         Try
-            loParameter.CPROPERTY_ID = CStr(R_Utility.R_GetStreamingContext(Of String)("CPROPERTY_ID"))
-            loParameter.CUSER_ID = CStr(R_Utility.R_GetStreamingContext(Of String)("CUSER_ID"))
-            loRtnTest = llBackEndClass.getCmbVehicleType(loParameter)
-            If loRtnTest IsNot Nothing Then
-                loResultChunk = R_Utility.R_GetChunkData(Of PAM00100Common.ComboboxDTO)(loRtnTest, R_BackEnd.R_BackGlobalVar.CHUNK_SIZE)
+            loParameter.CPROPERTY_ID = R_Utility.R_GetStreamingContext(Of String)("CPROPERTY_ID")
+            loParameter.CUSER_ID = R_Utility.R_GetStreamingContext(Of String)("CUSER_ID")
+            loRtn = llBackEndClass.getCmbVehicleType(loParameter)
+            If loRtn IsNot Nothing Then
+                loResultChunk = R_Utility.R_GetChunkData(Of PAM00100Common.ComboboxDTO)(loRtn, R_BackEnd.R_BackGlobalVar.CHUNK_SIZE)
 
                 loResult = R_StreamUtility(Of Byte()).WriteToMessage(loResultChunk.AsEnumerable, "getCmbVehicleType")
             End If
