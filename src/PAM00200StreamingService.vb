@@ -26,11 +26,10 @@ Public Class PAM00200StreamingService
         Dim loParam As New PAM00200DTO
 
         Try
-            ' CType to String on a String value changes nothing. The context value reaches the
-            ' back end as read, with no default.
-            lcProperty = CType(R_Utility.R_GetStreamingContext(Of String)("CPROPERTY_ID"), String)
-            lcQuota = CType(R_Utility.R_GetStreamingContext(Of String)("CQUOTA_ID"), String)
-            lcUser = CType(R_Utility.R_GetStreamingContext(Of String)("CUSER_ID"), String)
+            ' The context value reaches the back end as read, with no default.
+            lcProperty = R_Utility.R_GetStreamingContext(Of String)("CPROPERTY_ID")
+            lcQuota = R_Utility.R_GetStreamingContext(Of String)("CQUOTA_ID")
+            lcUser = R_Utility.R_GetStreamingContext(Of String)("CUSER_ID")
 
             loParam.CPROPERTY_ID = lcProperty
             loParam.CQUOTA_ID = lcQuota
@@ -70,8 +69,8 @@ Public Class PAM00200StreamingService
         Dim loParam As New PAM00200DTO
 
         Try
-            lcCompId = CType(R_Utility.R_GetStreamingContext(Of String)("CCOMPANY_ID"), String)
-            lcUser = CType(R_Utility.R_GetStreamingContext(Of String)("CUSER_ID"), String)
+            lcCompId = R_Utility.R_GetStreamingContext(Of String)("CCOMPANY_ID")
+            lcUser = R_Utility.R_GetStreamingContext(Of String)("CUSER_ID")
 
             loParam.CCOMPANY_ID = lcCompId
             loParam.CUSER_ID = lcUser
@@ -104,8 +103,8 @@ Public Class PAM00200StreamingService
         Dim loParam As New PAM00200DTO
 
         Try
-            lcProperty = CType(R_Utility.R_GetStreamingContext(Of String)("CPROPERTY_ID"), String)
-            lcUser = CType(R_Utility.R_GetStreamingContext(Of String)("CUSER_ID"), String)
+            lcProperty = R_Utility.R_GetStreamingContext(Of String)("CPROPERTY_ID")
+            lcUser = R_Utility.R_GetStreamingContext(Of String)("CUSER_ID")
 
             loParam.CPROPERTY_ID = lcProperty
             loParam.CUSER_ID = lcUser
@@ -137,8 +136,8 @@ Public Class PAM00200StreamingService
         Dim loParam As New PAM00200DTO
 
         Try
-            lcProperty = CType(R_Utility.R_GetStreamingContext(Of String)("CPROPERTY_ID"), String)
-            lcUser = CType(R_Utility.R_GetStreamingContext(Of String)("CUSER_ID"), String)
+            lcProperty = R_Utility.R_GetStreamingContext(Of String)("CPROPERTY_ID")
+            lcUser = R_Utility.R_GetStreamingContext(Of String)("CUSER_ID")
 
             loParam.CPROPERTY_ID = lcProperty
             loParam.CUSER_ID = lcUser
@@ -172,9 +171,9 @@ Public Class PAM00200StreamingService
         Dim loParam As New PAM00200DTO
 
         Try
-            lcProperty = CType(R_Utility.R_GetStreamingContext(Of String)("CPROPERTY_ID"), String)
-            lcQuota = CType(R_Utility.R_GetStreamingContext(Of String)("CQUOTA_ID"), String)
-            lcUser = CType(R_Utility.R_GetStreamingContext(Of String)("CUSER_ID"), String)
+            lcProperty = R_Utility.R_GetStreamingContext(Of String)("CPROPERTY_ID")
+            lcQuota = R_Utility.R_GetStreamingContext(Of String)("CQUOTA_ID")
+            lcUser = R_Utility.R_GetStreamingContext(Of String)("CUSER_ID")
 
             loParam.CPROPERTY_ID = lcProperty
             loParam.CQUOTA_ID = lcQuota
@@ -208,9 +207,9 @@ Public Class PAM00200StreamingService
         Dim loParam As New PAM00200DTO
 
         Try
-            lcProperty = CType(R_Utility.R_GetStreamingContext(Of String)("CPROPERTY_ID"), String)
-            lcQuota = CType(R_Utility.R_GetStreamingContext(Of String)("CQUOTA_ID"), String)
-            lcUser = CType(R_Utility.R_GetStreamingContext(Of String)("CUSER_ID"), String)
+            lcProperty = R_Utility.R_GetStreamingContext(Of String)("CPROPERTY_ID")
+            lcQuota = R_Utility.R_GetStreamingContext(Of String)("CQUOTA_ID")
+            lcUser = R_Utility.R_GetStreamingContext(Of String)("CUSER_ID")
 
             loParam.CPROPERTY_ID = lcProperty
             loParam.CQUOTA_ID = lcQuota
