@@ -15,8 +15,8 @@ Public Class PAR00100StreamingService
     Public Function GetCmbProperty() As Message Implements IPAR00100StreamingService.GetCmbProperty
         Dim lreturn As Message = Nothing
         Dim loExc As New R_Exception
-        Dim loEx As PAR00100Back.PAR00100CLS
-        loEx = New PAR00100Back.PAR00100CLS()
+        Dim loCls As PAR00100Back.PAR00100CLS
+        loCls = New PAR00100Back.PAR00100CLS()
 
         Dim loRtn As List(Of ComboboxDTO)
         Dim loData As PAR00100Back.PAR00100DTO = New PAR00100Back.PAR00100DTO()
@@ -25,7 +25,7 @@ Public Class PAR00100StreamingService
             loData.CCOMPANY_ID = R_Utility.R_GetStreamingContext("CCOMPANY_ID")
             loData.CUSER_ID = R_Utility.R_GetStreamingContext("CUSER_ID")
 
-            loRtn = loEx.GetCmbProperty(loData)
+            loRtn = loCls.GetCmbProperty(loData)
 
             ' If the back end returns Nothing, no message is built and lreturn stays Nothing.
             If loRtn IsNot Nothing Then
@@ -48,8 +48,8 @@ Public Class PAR00100StreamingService
     Public Function getReport() As Message Implements IPAR00100StreamingService.getReport
         Dim lreturn As Message = Nothing
         Dim loExc As New R_Exception
-        Dim loEx As PAR00100Back.PAR00100CLS
-        loEx = New PAR00100Back.PAR00100CLS()
+        Dim loCls As PAR00100Back.PAR00100CLS
+        loCls = New PAR00100Back.PAR00100CLS()
 
         Dim loRtn As List(Of PAR00100CommonDTO)
         Dim loData As PAR00100Back.PAR00100DTO = New PAR00100Back.PAR00100DTO()
@@ -60,7 +60,7 @@ Public Class PAR00100StreamingService
             loData.CPROPERTY_ID = R_Utility.R_GetStreamingContext("CPROPERTY_ID")
             loData.CPERIOD = R_Utility.R_GetStreamingContext("CPERIOD")
 
-            loRtn = loEx.getReport(loData)
+            loRtn = loCls.getReport(loData)
 
             If loRtn IsNot Nothing Then
                 Dim loResult As List(Of Byte()) = R_Utility.R_GetChunkData(Of PAR00100CommonDTO)(loRtn, R_BackGlobalVar.CHUNK_SIZE)

@@ -14,8 +14,8 @@ Public Class PAR00200StreamingService
     Public Function GetCmbProperty() As Message Implements IPAR00200StreamingService.GetCmbProperty
         Dim lreturn As Message = Nothing
         Dim loExc As New R_Exception
-        Dim loEx As PAR00200Back.PAR00200CLS
-        loEx = New PAR00200Back.PAR00200CLS()
+        Dim loCls As PAR00200Back.PAR00200CLS
+        loCls = New PAR00200Back.PAR00200CLS()
 
         Dim loRtn As List(Of ComboboxDTO)
         Dim loData As PAR00200Back.PAR00200DTO = New PAR00200Back.PAR00200DTO()
@@ -24,7 +24,7 @@ Public Class PAR00200StreamingService
             loData.CCOMPANY_ID = R_Utility.R_GetStreamingContext("CCOMPANY_ID")
             loData.CUSER_ID = R_Utility.R_GetStreamingContext("CUSER_ID")
 
-            loRtn = loEx.GetCmbProperty(loData)
+            loRtn = loCls.GetCmbProperty(loData)
 
             If loRtn IsNot Nothing Then
                 Dim loResult As List(Of Byte()) = R_Utility.R_GetChunkData(Of ComboboxDTO)(loRtn, R_BackGlobalVar.CHUNK_SIZE)
@@ -46,8 +46,8 @@ Public Class PAR00200StreamingService
     Public Function getCmbVehicleType() As Message Implements IPAR00200StreamingService.getCmbVehicleType
         Dim lreturn As Message = Nothing
         Dim loExc As New R_Exception
-        Dim loEx As PAR00200Back.PAR00200CLS
-        loEx = New PAR00200Back.PAR00200CLS()
+        Dim loCls As PAR00200Back.PAR00200CLS
+        loCls = New PAR00200Back.PAR00200CLS()
 
         Dim loRtn As List(Of ComboboxDTO)
         Dim loData As PAR00200Back.PAR00200DTO = New PAR00200Back.PAR00200DTO()
@@ -56,7 +56,7 @@ Public Class PAR00200StreamingService
             loData.CPROPERTY_ID = R_Utility.R_GetStreamingContext("CPROPERTY_ID")
             loData.CUSER_ID = R_Utility.R_GetStreamingContext("CUSER_ID")
 
-            loRtn = loEx.getCmbVehicleType(loData)
+            loRtn = loCls.getCmbVehicleType(loData)
             ' When the back end returns Nothing, the method returns Nothing instead of an empty
             ' stream.
             If loRtn IsNot Nothing Then
@@ -76,8 +76,8 @@ Public Class PAR00200StreamingService
     Public Function getReport() As Message Implements IPAR00200StreamingService.getReport
         Dim lreturn As Message = Nothing
         Dim loExc As New R_Exception
-        Dim loEx As PAR00200Back.PAR00200CLS
-        loEx = New PAR00200Back.PAR00200CLS()
+        Dim loCls As PAR00200Back.PAR00200CLS
+        loCls = New PAR00200Back.PAR00200CLS()
 
         Dim loRtn As List(Of PAR00200CommonDTO)
         Dim loData As PAR00200Back.PAR00200DTO = New PAR00200Back.PAR00200DTO()
@@ -89,7 +89,7 @@ Public Class PAR00200StreamingService
             loData.CVEHICLE_TYPE = R_Utility.R_GetStreamingContext("CVEHICLE_TYPE")
             loData.CPERIOD = R_Utility.R_GetStreamingContext("CPERIOD")
 
-            loRtn = loEx.getReport(loData)
+            loRtn = loCls.getReport(loData)
 
             If loRtn IsNot Nothing Then
                 Dim loResult As List(Of Byte()) = R_Utility.R_GetChunkData(Of PAR00200CommonDTO)(loRtn, R_BackGlobalVar.CHUNK_SIZE)

@@ -14,8 +14,8 @@ Public Class PAR00300StreamingService
     Public Function GetCmbProperty() As Message Implements IPAR00300StreamingService.GetCmbProperty
         Dim lreturn As Message = Nothing
         Dim loExc As New R_Exception
-        Dim loEx As PAR00300Back.PAR00300CLS
-        loEx = New PAR00300Back.PAR00300CLS()
+        Dim loCls As PAR00300Back.PAR00300CLS
+        loCls = New PAR00300Back.PAR00300CLS()
 
         Dim loRtn As List(Of ComboboxDTO)
         Dim loData As PAR00300Back.PAR00300DTO = New PAR00300Back.PAR00300DTO()
@@ -24,7 +24,7 @@ Public Class PAR00300StreamingService
             loData.CCOMPANY_ID = R_Utility.R_GetStreamingContext("CCOMPANY_ID")
             loData.CUSER_ID = R_Utility.R_GetStreamingContext("CUSER_ID")
 
-            loRtn = loEx.GetCmbProperty(loData)
+            loRtn = loCls.GetCmbProperty(loData)
 
             If loRtn IsNot Nothing Then
                 Dim loResult As List(Of Byte()) = R_Utility.R_GetChunkData(Of ComboboxDTO)(loRtn, R_BackGlobalVar.CHUNK_SIZE)
@@ -42,8 +42,8 @@ Public Class PAR00300StreamingService
     Public Function getReport() As Message Implements IPAR00300StreamingService.getReport
         Dim lreturn As Message = Nothing
         Dim loExc As New R_Exception
-        Dim loEx As PAR00300Back.PAR00300CLS
-        loEx = New PAR00300Back.PAR00300CLS()
+        Dim loCls As PAR00300Back.PAR00300CLS
+        loCls = New PAR00300Back.PAR00300CLS()
 
         Dim loRtn As List(Of PAR00300CommonDTO)
         Dim loData As PAR00300Back.PAR00300DTO = New PAR00300Back.PAR00300DTO()
@@ -65,7 +65,7 @@ Public Class PAR00300StreamingService
             ' Unlike the PAR00100 and PAR00200 reports, this one also reads CUSER_ID.
             loData.CUSER_ID = R_Utility.R_GetStreamingContext("CUSER_ID")
 
-            loRtn = loEx.getReport(loData)
+            loRtn = loCls.getReport(loData)
 
             ' A Nothing result leaves lreturn as Nothing. Errors are held until after the Try.
             If loRtn IsNot Nothing Then
@@ -88,8 +88,8 @@ Public Class PAR00300StreamingService
     Public Function getCmbBuilding() As Message Implements IPAR00300StreamingService.getCmbBuilding
         Dim lreturn As Message = Nothing
         Dim loExc As New R_Exception
-        Dim loEx As PAR00300Back.PAR00300CLS
-        loEx = New PAR00300Back.PAR00300CLS()
+        Dim loCls As PAR00300Back.PAR00300CLS
+        loCls = New PAR00300Back.PAR00300CLS()
 
         Dim loRtn As List(Of ComboboxDTO)
         Dim loData As PAR00300Back.PAR00300DTO = New PAR00300Back.PAR00300DTO()
@@ -99,7 +99,7 @@ Public Class PAR00300StreamingService
             loData.CPROPERTY_ID = R_Utility.R_GetStreamingContext("CPROPERTY_ID")
             loData.CUSER_ID = R_Utility.R_GetStreamingContext("CUSER_ID")
 
-            loRtn = loEx.getCmbBuilding(loData)
+            loRtn = loCls.getCmbBuilding(loData)
 
             If loRtn IsNot Nothing Then
                 Dim loResult As List(Of Byte()) = R_Utility.R_GetChunkData(Of ComboboxDTO)(loRtn, R_BackGlobalVar.CHUNK_SIZE)
@@ -121,8 +121,8 @@ Public Class PAR00300StreamingService
     Public Function getCmbTenant() As Message Implements IPAR00300StreamingService.getCmbTenant
         Dim lreturn As Message = Nothing
         Dim loExc As New R_Exception
-        Dim loEx As PAR00300Back.PAR00300CLS
-        loEx = New PAR00300Back.PAR00300CLS()
+        Dim loCls As PAR00300Back.PAR00300CLS
+        loCls = New PAR00300Back.PAR00300CLS()
 
         Dim loRtn As List(Of ComboboxDTO)
         Dim loData As PAR00300Back.PAR00300DTO = New PAR00300Back.PAR00300DTO()
@@ -134,7 +134,7 @@ Public Class PAR00300StreamingService
             loData.CUNIT_ID = R_Utility.R_GetStreamingContext("CUNIT_ID")
             loData.CUSER_ID = R_Utility.R_GetStreamingContext("CUSER_ID")
 
-            loRtn = loEx.getCmbTenant(loData)
+            loRtn = loCls.getCmbTenant(loData)
 
             If loRtn IsNot Nothing Then
                 Dim loResult As List(Of Byte()) = R_Utility.R_GetChunkData(Of ComboboxDTO)(loRtn, R_BackGlobalVar.CHUNK_SIZE)
@@ -157,8 +157,8 @@ Public Class PAR00300StreamingService
     Public Function getCmbUnit() As Message Implements IPAR00300StreamingService.getCmbUnit
         Dim lreturn As Message = Nothing
         Dim loExc As New R_Exception
-        Dim loEx As PAR00300Back.PAR00300CLS
-        loEx = New PAR00300Back.PAR00300CLS()
+        Dim loCls As PAR00300Back.PAR00300CLS
+        loCls = New PAR00300Back.PAR00300CLS()
 
         Dim loRtn As List(Of ComboboxDTO)
         Dim loData As PAR00300Back.PAR00300DTO = New PAR00300Back.PAR00300DTO()
@@ -169,7 +169,7 @@ Public Class PAR00300StreamingService
             loData.CBUILDING_ID = R_Utility.R_GetStreamingContext("CBUILDING_ID")
             loData.CUSER_ID = R_Utility.R_GetStreamingContext("CUSER_ID")
 
-            loRtn = loEx.getCmbUnit(loData)
+            loRtn = loCls.getCmbUnit(loData)
 
             If loRtn IsNot Nothing Then
                 Dim loResult As List(Of Byte()) = R_Utility.R_GetChunkData(Of ComboboxDTO)(loRtn, R_BackGlobalVar.CHUNK_SIZE)

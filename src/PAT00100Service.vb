@@ -11,13 +11,13 @@ Partial Public Class PAT00100Service
 
     Public Sub Svc_R_Delete(ByVal poEntity As PAT00100Back.PAT00100DTO) Implements IPAT00100Service.Svc_R_Delete
         Dim loExc As New R_Exception
-        Dim loEx As PAT00100CLS
-        loEx = New PAT00100CLS()
+        Dim loCls As PAT00100CLS
+        loCls = New PAT00100CLS()
 
         ' Any back-end exception is added to loExc and raised by the call after the Try. This Sub
         ' gives no other sign of failure.
         Try
-            loEx.R_Delete(poEntity)
+            loCls.R_Delete(poEntity)
         Catch ex As Exception
             loExc.Add(ex)
         End Try
@@ -27,13 +27,13 @@ Partial Public Class PAT00100Service
 
     Public Function Svc_R_GetRecord(ByVal poEntity As PAT00100DTO) As PAT00100DTO Implements IPAT00100Service.Svc_R_GetRecord
         Dim loExc As New R_Exception
-        Dim loEx As PAT00100Back.PAT00100CLS
-        loEx = New PAT00100Back.PAT00100CLS()
+        Dim loCls As PAT00100Back.PAT00100CLS
+        loCls = New PAT00100Back.PAT00100CLS()
         ' Stays Nothing if R_GetRecord throws.
         Dim loResult As PAT00100DTO = Nothing
 
         Try
-            loResult = loEx.R_GetRecord(poEntity)
+            loResult = loCls.R_GetRecord(poEntity)
         Catch ex As Exception
             loExc.Add(ex)
         End Try
@@ -44,13 +44,13 @@ Partial Public Class PAT00100Service
 
     Public Function Svc_R_Save(ByVal poEntity As PAT00100DTO, ByVal poCRUDMode As R_Common.eCRUDMode) As PAT00100DTO Implements IPAT00100Service.Svc_R_Save
         Dim loExc As New R_Exception
-        Dim loEx As PAT00100Back.PAT00100CLS
-        loEx = New PAT00100Back.PAT00100CLS()
+        Dim loCls As PAT00100Back.PAT00100CLS
+        loCls = New PAT00100Back.PAT00100CLS()
         Dim loResult As PAT00100DTO = Nothing
 
         Try
             ' poCRUDMode is passed through unchanged; this layer does no mode check of its own.
-            loResult = loEx.R_Save(poEntity, poCRUDMode)
+            loResult = loCls.R_Save(poEntity, poCRUDMode)
         Catch ex As Exception
             loExc.Add(ex)
         End Try
@@ -65,10 +65,10 @@ Partial Public Class PAT00100Service
     ''' </summary>
     Public Sub doUpdateRFID(ByVal poParam As PAT00100DTO) Implements IPAT00100Service.doUpdateRFID
         Dim loExc As New R_Exception
-        Dim loEx As PAT00100CLS
-        loEx = New PAT00100CLS()
+        Dim loCls As PAT00100CLS
+        loCls = New PAT00100CLS()
         Try
-            loEx.doUpdateRFID(poParam)
+            loCls.doUpdateRFID(poParam)
         Catch ex As Exception
             loExc.Add(ex)
         End Try
@@ -80,12 +80,12 @@ Partial Public Class PAT00100Service
     ''' </summary>
     Public Function getTermConditionParking(ByVal poParam As String) As String Implements IPAT00100Service.getTermConditionParking
         Dim loExc As New R_Exception
-        Dim loEx As PAT00100CLS
-        loEx = New PAT00100CLS()
+        Dim loCls As PAT00100CLS
+        loCls = New PAT00100CLS()
 
         Dim loRes As String = ""
         Try
-            loRes = loEx.getTermConditionParking(poParam)
+            loRes = loCls.getTermConditionParking(poParam)
         Catch ex As Exception
             loExc.Add(ex)
         End Try
@@ -95,12 +95,12 @@ Partial Public Class PAT00100Service
 
     Public Function getTotalParkingFee(ByVal poParam As PAT00100DTO) As PAT00100DTO Implements IPAT00100Service.getTotalParkingFee
         Dim loExc As New R_Exception
-        Dim loEx As PAT00100CLS
-        loEx = New PAT00100CLS()
+        Dim loCls As PAT00100CLS
+        loCls = New PAT00100CLS()
 
         Dim loRes As PAT00100DTO = Nothing
         Try
-            loRes = loEx.getTotalParkingFee(poParam)
+            loRes = loCls.getTotalParkingFee(poParam)
         Catch ex As Exception
             loExc.Add(ex)
         End Try
@@ -110,13 +110,13 @@ Partial Public Class PAT00100Service
 
     Public Function getFreeParking(ByVal poParam As PAT00100DTO) As Boolean Implements IPAT00100Service.getFreeParking
         Dim loExc As New R_Exception
-        Dim loEx As PAT00100CLS
-        loEx = New PAT00100CLS()
+        Dim loCls As PAT00100CLS
+        loCls = New PAT00100CLS()
 
         ' Not initialised explicitly; a Boolean local starts as False.
         Dim loRes As Boolean
         Try
-            loRes = loEx.getFreeParking(poParam)
+            loRes = loCls.getFreeParking(poParam)
         Catch ex As Exception
             loExc.Add(ex)
         End Try
@@ -126,12 +126,12 @@ Partial Public Class PAT00100Service
 
     Public Function getNoofVehicle(ByVal poParam As PAT00100DTO) As PAT00100DTO Implements IPAT00100Service.getNoofVehicle
         Dim loExc As New R_Exception
-        Dim loEx As PAT00100CLS
-        loEx = New PAT00100CLS()
+        Dim loCls As PAT00100CLS
+        loCls = New PAT00100CLS()
 
         Dim loRes As PAT00100DTO = Nothing
         Try
-            loRes = loEx.getNoofVehicle(poParam)
+            loRes = loCls.getNoofVehicle(poParam)
         Catch ex As Exception
             loExc.Add(ex)
         End Try
@@ -145,10 +145,10 @@ Partial Public Class PAT00100Service
     ''' </summary>
     Public Sub doReplacementPoliceNo(ByVal poParam As PAT00100DTO) Implements IPAT00100Service.doReplacementPoliceNo
         Dim loExc As New R_Exception
-        Dim loEx As PAT00100CLS
-        loEx = New PAT00100CLS()
+        Dim loCls As PAT00100CLS
+        loCls = New PAT00100CLS()
         Try
-            loEx.doReplacementPoliceNo(poParam)
+            loCls.doReplacementPoliceNo(poParam)
         Catch ex As Exception
             loExc.Add(ex)
         End Try
