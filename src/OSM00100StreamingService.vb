@@ -15,18 +15,18 @@ Public Class OSM00100StreamingService : Implements IOSM00100StreamingService
         Dim loEx As New R_Exception
         Dim loCls As New OSM00100CLS
         Dim loByteData As List(Of Byte())
-        Dim loProfileDTO As OSM00100DTO
+        Dim loParam As OSM00100DTO
         Dim loResult As System.ServiceModel.Channels.Message = Nothing
-        loProfileDTO = New OSM00100DTO
+        loParam = New OSM00100DTO
         Dim loReturn As List(Of OSM00100CommonDTO)
 
         Try
-            With loProfileDTO
+            With loParam
                 .CCOMPANY_ID = R_Utility.R_GetStreamingContext("CCOMPANY_ID")
                 .CUSER_LOGIN = R_Utility.R_GetStreamingContext("CUSER_LOGIN")
             End With
 
-            loReturn = loCls.GetCmbProperty(loProfileDTO)
+            loReturn = loCls.GetCmbProperty(loParam)
 
             ' When the back end returns Nothing, no message is built and the caller gets
             ' Nothing instead of a stream.

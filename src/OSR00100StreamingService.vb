@@ -12,18 +12,18 @@ Public Class OSR00100StreamingService : Implements IOSR00100StreamingService
         Dim loEx As New R_Exception
         Dim loCls As New OSR00100CLS
         Dim loByteData As List(Of Byte())
-        Dim loProfileDTO As OSR00100DTO
+        Dim loParam As OSR00100DTO
         Dim loResult As System.ServiceModel.Channels.Message = Nothing
-        loProfileDTO = New OSR00100DTO
+        loParam = New OSR00100DTO
         Dim loReturn As List(Of OSR00100CommonDTO)
 
         Try
-            With loProfileDTO
+            With loParam
                 .CCOMPANY_ID = R_Utility.R_GetStreamingContext("CCOMPANY_ID")
                 .CUSER_LOGIN = R_Utility.R_GetStreamingContext("CUSER_LOGIN")
             End With
 
-            loReturn = loCls.GetCmbProperty(loProfileDTO)
+            loReturn = loCls.GetCmbProperty(loParam)
 
             If loReturn IsNot Nothing Then
                 loByteData = R_Utility.R_GetChunkData(loReturn, R_BackGlobalVar.CHUNK_SIZE)
@@ -84,19 +84,19 @@ Public Class OSR00100StreamingService : Implements IOSR00100StreamingService
         Dim loEx As New R_Exception
         Dim loCls As New OSR00100CLS
         Dim loByteData As List(Of Byte())
-        Dim loProfileDTO As OSR00100DTO
+        Dim loParam As OSR00100DTO
         Dim loResult As System.ServiceModel.Channels.Message = Nothing
-        loProfileDTO = New OSR00100DTO
+        loParam = New OSR00100DTO
         Dim loReturn As List(Of OSR00100CommonDTO)
 
         Try
-            With loProfileDTO
+            With loParam
                 .CCOMPANY_ID = R_Utility.R_GetStreamingContext("CCOMPANY_ID")
                 .CPROPERTY_ID = R_Utility.R_GetStreamingContext("CPROPERTY_ID")
                 .CFILTER = R_Utility.R_GetStreamingContext("CFILTER")
             End With
 
-            loReturn = loCls.GetCmbVendor(loProfileDTO)
+            loReturn = loCls.GetCmbVendor(loParam)
 
             ' A Nothing from the back end leaves loResult as Nothing.
             If loReturn IsNot Nothing Then
