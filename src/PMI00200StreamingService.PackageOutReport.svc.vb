@@ -14,7 +14,7 @@ Partial Public Class PMI00200StreamingService
     Public Function GetPackageOutReport() As System.ServiceModel.Channels.Message Implements IPMI00200StreamingService.GetPackageOutReport
         Dim loEx As New R_Exception
         Dim loStreamingCls As New PMI00200CLS
-        Dim loRtnChunck As List(Of Byte())
+        Dim loRtnChunk As List(Of Byte())
         Dim loRtnMsg As System.ServiceModel.Channels.Message = Nothing
         Dim loParameter As PMI00200DTO = New PMI00200DTO
         Dim loRtn As List(Of PMI00200CommonDTO)
@@ -36,8 +36,8 @@ Partial Public Class PMI00200StreamingService
             loRtn = loStreamingCls.GetPackageOutReport(loParameter)
 
             If loRtn IsNot Nothing Then
-                loRtnChunck = R_Utility.R_GetChunkData(Of PMI00200CommonDTO)(loRtn, R_BackGlobalVar.CHUNK_SIZE)
-                loRtnMsg = R_StreamUtility(Of Byte()).WriteToMessage(loRtnChunck.AsEnumerable, "GetPackageOutReport")
+                loRtnChunk = R_Utility.R_GetChunkData(Of PMI00200CommonDTO)(loRtn, R_BackGlobalVar.CHUNK_SIZE)
+                loRtnMsg = R_StreamUtility(Of Byte()).WriteToMessage(loRtnChunk.AsEnumerable, "GetPackageOutReport")
             End If
 
         Catch ex As Exception

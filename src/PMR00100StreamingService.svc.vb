@@ -16,7 +16,7 @@ Public Class PMR00100StreamingService
     Public Function GetCmbProperty() As System.ServiceModel.Channels.Message Implements IPMR00100StreamingService.GetCmbProperty
         Dim loEx As New R_Exception
         Dim loStreamingCls As New PMR00100CLS
-        Dim loRtnChunck As List(Of Byte())
+        Dim loRtnChunk As List(Of Byte())
         Dim loRtnMsg As System.ServiceModel.Channels.Message = Nothing
         Dim loParameter As PMR00100DTO = New PMR00100DTO
         Dim loRtn As List(Of PMR00100CommonDTO)
@@ -31,8 +31,8 @@ Public Class PMR00100StreamingService
             loRtn = loStreamingCls.GetCmbProperty(loParameter)
 
             If loRtn IsNot Nothing Then
-                loRtnChunck = R_Utility.R_GetChunkData(Of PMR00100CommonDTO)(loRtn, R_BackGlobalVar.CHUNK_SIZE)
-                loRtnMsg = R_StreamUtility(Of Byte()).WriteToMessage(loRtnChunck.AsEnumerable, "GetCmbProperty")
+                loRtnChunk = R_Utility.R_GetChunkData(Of PMR00100CommonDTO)(loRtn, R_BackGlobalVar.CHUNK_SIZE)
+                loRtnMsg = R_StreamUtility(Of Byte()).WriteToMessage(loRtnChunk.AsEnumerable, "GetCmbProperty")
             End If
 
         Catch ex As Exception
@@ -45,23 +45,23 @@ Public Class PMR00100StreamingService
 
     Public Function GetCmbTower() As System.ServiceModel.Channels.Message Implements IPMR00100StreamingService.GetCmbTower
 
-        Dim lcRtn As String
+        Dim lcPropertyId As String
 
         Dim loEx As New R_Exception
         Dim loStreamingCls As New PMR00100CLS
         Dim loRtn As List(Of ComboBoxDTO)
 
-        Dim loRtnChunck As List(Of Byte())
+        Dim loRtnChunk As List(Of Byte())
         Dim loRtnMsg As System.ServiceModel.Channels.Message = Nothing
-        lcRtn = ""
+        lcPropertyId = ""
 
         Try
-            lcRtn = R_Utility.R_GetStreamingContext("CPROPERTY_ID")
-            loRtn = loStreamingCls.GetCmbTower(lcRtn)
+            lcPropertyId = R_Utility.R_GetStreamingContext("CPROPERTY_ID")
+            loRtn = loStreamingCls.GetCmbTower(lcPropertyId)
 
             If loRtn IsNot Nothing Then
-                loRtnChunck = R_Utility.R_GetChunkData(Of ComboBoxDTO)(loRtn, R_BackGlobalVar.CHUNK_SIZE)
-                loRtnMsg = R_StreamUtility(Of Byte()).WriteToMessage(loRtnChunck.AsEnumerable, "GetCmbTower")
+                loRtnChunk = R_Utility.R_GetChunkData(Of ComboBoxDTO)(loRtn, R_BackGlobalVar.CHUNK_SIZE)
+                loRtnMsg = R_StreamUtility(Of Byte()).WriteToMessage(loRtnChunk.AsEnumerable, "GetCmbTower")
             End If
 
         Catch ex As Exception
@@ -79,7 +79,7 @@ Public Class PMR00100StreamingService
     Public Function getPackageSummaryReport() As System.ServiceModel.Channels.Message Implements IPMR00100StreamingService.getPackageSummaryReport
         Dim loEx As New R_Exception
         Dim loStreamingCls As New PMR00100CLS
-        Dim loRtnChunck As List(Of Byte())
+        Dim loRtnChunk As List(Of Byte())
         Dim loRtnMsg As System.ServiceModel.Channels.Message = Nothing
         Dim loParameter As PMR00100DTO = New PMR00100DTO
         Dim loRtn As List(Of PMR00100CommonDTO)
@@ -97,8 +97,8 @@ Public Class PMR00100StreamingService
 
             ' A Nothing result returns a Nothing message, not an empty stream.
             If loRtn IsNot Nothing Then
-                loRtnChunck = R_Utility.R_GetChunkData(Of PMR00100CommonDTO)(loRtn, R_BackGlobalVar.CHUNK_SIZE)
-                loRtnMsg = R_StreamUtility(Of Byte()).WriteToMessage(loRtnChunck.AsEnumerable, "getPackageSummaryReport")
+                loRtnChunk = R_Utility.R_GetChunkData(Of PMR00100CommonDTO)(loRtn, R_BackGlobalVar.CHUNK_SIZE)
+                loRtnMsg = R_StreamUtility(Of Byte()).WriteToMessage(loRtnChunk.AsEnumerable, "getPackageSummaryReport")
             End If
 
         Catch ex As Exception
