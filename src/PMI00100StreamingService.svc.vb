@@ -131,16 +131,15 @@ Public Class PMI00100StreamingService
         Dim larrResult As List(Of Byte())
         Dim loRtn As ServiceModel.Channels.Message = Nothing
         Dim larrEntity As List(Of PMI00100CommonDTO)
-        Dim lcUNIT_ID As String
+        Dim lcREFERENCE_NO As String
 
         loPMI00100Cls = New PMI00100CLS()
 
         Try
-            lcUNIT_ID = ""
-            ' The unit value comes from the CREFERENCE_NO key, not from a unit key. The caller
-            ' must store it there.
-            lcUNIT_ID = CType(R_Utility.R_GetStreamingContext("CREFERENCE_NO"), String)
-            larrEntity = loPMI00100Cls.GetGridDetailList(lcUNIT_ID)
+            lcREFERENCE_NO = ""
+            ' The package's reference number comes from the CREFERENCE_NO key.
+            lcREFERENCE_NO = CType(R_Utility.R_GetStreamingContext("CREFERENCE_NO"), String)
+            larrEntity = loPMI00100Cls.GetGridDetailList(lcREFERENCE_NO)
 
 
             If larrEntity IsNot Nothing Then

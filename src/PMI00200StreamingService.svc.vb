@@ -134,15 +134,14 @@ Partial Public Class PMI00200StreamingService
         Dim larrResult As List(Of Byte())
         Dim loRtn As ServiceModel.Channels.Message = Nothing
         Dim larrEntity As List(Of PMI00200CommonDTO)
-        Dim lcUNIT_ID As String
+        Dim lcREFERENCE_NO As String
 
         loPMI00200Cls = New PMI00200CLS()
 
         Try
-            ' The unit value is read from the CREFERENCE_NO key, so the caller must store it there
-            ' and not under a unit key.
-            lcUNIT_ID = CType(R_Utility.R_GetStreamingContext(ContextConstant.CREFERENCE_NO), String)
-            larrEntity = loPMI00200Cls.GetGridDetailList(lcUNIT_ID)
+            ' The package's reference number is read from the CREFERENCE_NO key.
+            lcREFERENCE_NO = CType(R_Utility.R_GetStreamingContext(ContextConstant.CREFERENCE_NO), String)
+            larrEntity = loPMI00200Cls.GetGridDetailList(lcREFERENCE_NO)
 
 
             If larrEntity IsNot Nothing Then
