@@ -19,7 +19,7 @@ Public Class SAM02600StreamingService
         Dim loCls As New SAM02600Cls()
         Dim loResult As List(Of SAM02600DTOnon)
         Dim chunks As New List(Of Byte())
-        Dim lp_Result As Message = Nothing
+        Dim loRtnMessage As Message = Nothing
 
         Try
             loResult = loCls.GetData()
@@ -27,7 +27,7 @@ Public Class SAM02600StreamingService
             ' Chunking happens inside the Try, so an error at this step also becomes a fault.
             chunks = R_Utility.R_GetChunkData(loResult, R_BackGlobalVar.CHUNK_SIZE)
 
-            lp_Result = R_StreamUtility(Of Byte()).WriteToMessage(chunks.AsEnumerable(), "GetData")
+            loRtnMessage = R_StreamUtility(Of Byte()).WriteToMessage(chunks.AsEnumerable(), "GetData")
         Catch ex As Exception
             loEx.Add(ex)
         End Try
@@ -35,7 +35,7 @@ Public Class SAM02600StreamingService
 
         loEx.ConvertAndThrowToServiceExceptionIfErrors()
 
-        Return lp_Result
+        Return loRtnMessage
 
     End Function
 

@@ -19,7 +19,7 @@ Public Class SAM02700StreamingService
         Dim loCls As New SAM02700Cls()
         Dim loResult As List(Of SAM02700DTOnon)
         Dim chunks As New List(Of Byte())
-        Dim lp_Result As Message = Nothing
+        Dim loRtnMessage As Message = Nothing
 
         Try
             loResult = loCls.GetData()
@@ -27,14 +27,14 @@ Public Class SAM02700StreamingService
             ' Chunking inside the Try means a failure here is reported as a fault too.
             chunks = R_Utility.R_GetChunkData(loResult, R_BackGlobalVar.CHUNK_SIZE)
 
-            lp_Result = R_StreamUtility(Of Byte()).WriteToMessage(chunks.AsEnumerable(), "GetData")
+            loRtnMessage = R_StreamUtility(Of Byte()).WriteToMessage(chunks.AsEnumerable(), "GetData")
         Catch ex As Exception
             loEx.Add(ex)
         End Try
 
         loEx.ConvertAndThrowToServiceExceptionIfErrors()
 
-        Return lp_Result
+        Return loRtnMessage
 
     End Function
 
