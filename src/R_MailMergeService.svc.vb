@@ -31,21 +31,21 @@ Public Class R_MailMergeService
     ''' </summary>
     Public Function R_LoadMailMergeDoc(poMailMergePar As R_Common.R_MailMergePar) As Byte() Implements R_Common.IR_MailMergeService.R_LoadMailMergeDoc
         Dim loEx As New R_Exception
-        Dim loBson As Byte() = Nothing
-        Dim loDb As R_BackEnd.R_MailMergeBack
+        Dim loDocument As Byte() = Nothing
+        Dim loMailMerge As R_BackEnd.R_MailMergeBack
 
         Try
-            loDb = New R_BackEnd.R_MailMergeBack()
+            loMailMerge = New R_BackEnd.R_MailMergeBack()
             ' The bytes from the back end are passed through unchanged. Nothing from a successful
             ' call is returned as Nothing.
-            loBson = loDb.R_LoadMailMergeDoc(poMailMergePar)
+            loDocument = loMailMerge.R_LoadMailMergeDoc(poMailMergePar)
         Catch ex As Exception
             loEx.Add(ex)
         End Try
 
         loEx.ConvertAndThrowToServiceExceptionIfErrors()
 
-        Return loBson
+        Return loDocument
     End Function
 
 End Class
